@@ -1,0 +1,61 @@
+Public Class frmAddEvent
+
+    Private Sub frmAddEvent_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        lblUnit.Text = frmMain.Unit
+        Dim index As Int16
+        Dim temp As Single
+        ' Location choices are the primary trace's X values, rounded to three decimals.
+        For index = 0 To frmMain.zg1.GraphPane.CurveList(frmMain.TraceInfo(frmMain.PrimaryTraceIndex, 0)).Points.Count - 1
+            temp = FormatNumber(frmMain.zg1.GraphPane.CurveList(frmMain.TraceInfo(frmMain.PrimaryTraceIndex, 0)).Points(index).X, 3)
+            cmbLocation.Items.Add(temp)
+        Next
+
+    End Sub
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        Dim Eventindex As Int16
+        Dim index As Int16
+        Dim tmp As Single
+        Dim j As Int16
+        ' The event text must match a listed type exactly, or the user is prompted and nothing is
+        ' added.
+        For index = 0 To cmbEventType.Items.Count - 1
+            If cmbEventType.Text = cmbEventType.Items(index).ToString Then
+                Exit For
+            Else
+                If index = cmbEventType.Items.Count - 1 Then
+                    MessageBox.Show("Please Select Event Type")
+                    Exit Sub
+                End If
+            End If
+        Next
+        ' Takes the first point at or past the entered distance and uses the point before it. With
+        ' points 0.000, 0.125 and 0.250 and 0.200 entered, Eventindex is 1.
+        For j = 0 To cmbLocation.Items.Count - 1
+            tmp = FormatNumber(cmbLocation.Items(j).ToString, 3)
+            If cmbLocation.Text <= tmp Then
+                Eventindex = j - 1
+                Exit For
+            Else
+                If j = cmbLocation.Items.Count - 1 Then
+                    MessageBox.Show("Please Select Location")
+                    Exit Sub
+                End If
+            End If
+
+        Next
+
+        frmMain.AddEvent(cmbEventType.SelectedIndex, Eventindex)
+        Me.Close()
+
+        Exit Sub
+
+
+    End Sub
+
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
+        Me.Close()
+
+        Exit Sub
+    End Sub
+End Class

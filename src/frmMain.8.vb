@@ -1,0 +1,276 @@
+Option Explicit On
+Imports System.IO
+Imports System.Text
+Imports System.Drawing.Printing
+Imports System.Math
+Imports System.Drawing.Drawing2D
+
+Partial Public Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Public Sub SaveTrace(ByVal SaveFileName As String)
+        If TraceCount() = 0 Then
+            MessageBox.Show("No Trace is Loaded")
+            Exit Sub
+        End If
+
+        ' Telcordia (.SOR) traces are never rewritten here; only the native text format is saved.
+        If Microsoft.VisualBasic.Right(TraceInfo(PrimaryTraceIndex, 0), 3).ToUpper() = "SOR" Then
+            MessageBox.Show("Changes to Telcordia Formatted Files Cannot Be Saved." & vbLf & "Please Make The Changes to The Original OTDR File.")
+            Exit Sub
+        End If
+        Try
+            ' Short line counter: a source with more than 32767 lines overflows, and the Catch
+            ' below reports it.
+            Dim LastIndex As Short = 0
+            Dim filereader As StreamReader = New StreamReader(TraceInfo(PrimaryTraceIndex, 0))
+            Dim FileStream As String = TraceInfo(PrimaryTraceIndex, 2)
+            Dim Ignore As Short
+            If FileStream = ("1") Then
+                Ignore = 4098
+            Else
+                Ignore = 8194
+            End If
+
+            Dim filetext As StringBuilder = New StringBuilder
+            Dim curLine As String
+            Do
+                curLine = filereader.ReadLine
+                If curLine = Nothing Then
+                    Exit Do
+                End If
+
+                ' Only that one line is swapped for the text in column 1; every other line is
+                ' copied unchanged.
+                If LastIndex = Ignore Then
+                    filetext.AppendLine(TraceInfo(PrimaryTraceIndex, 1))
+                Else
+                    filetext.AppendLine(curLine)
+                End If
+                LastIndex = CShort(LastIndex + 1)
+            Loop
+            filereader.Close()
+            filereader.Dispose()
+            ' The whole file is built in memory first, so SaveFileName may be the same path as the
+            ' source.
+            Dim filewriter As StreamWriter = New StreamWriter(SaveFileName, False)
+            filewriter.Write(filetext.ToString())
+            filewriter.Close()
+            filewriter.Dispose()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message())
+        End Try
+    End Sub
+
+    Private Sub DeleteTraceFiles()
+        If MessageBox.Show("Are You Sure You Want To Move These Files to the Recycle Bin?", "Delete Trace Files", MessageBoxButtons.OKCancel) = Windows.Forms.DialogResult.Cancel Then
+            Exit Sub
+        End If
+
+        Dim i As Short
+        Dim TraceFileName As String
+        ' Files are deleted one at a time; a failure is shown and the loop carries on with the
+        ' next selected item.
+        For i = 0 To CShort(TraceList.SelectedItems.Count - 1)
+            Try
+                TraceFileName = TraceListDirectory & TraceList.Items(TraceList.SelectedItems(i).Index).Text
+                My.Computer.FileSystem.DeleteFile(TraceFileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            Catch ex As Exception
+                MessageBox.Show(ex.Message())
+            End Try
+        Next
+
+        ' Runs only after the loop, because the loop reads TraceList.SelectedItems by index.
+        RemoveTraceFromList()
+        SaveTraceList(False)
+    End Sub
+
+    Private Function GetModelNumber(ByVal UnfinishedModel As String) As String
+        ' Default model text is the code minus 54 plus "99A", e.g. "150" gives 96 and "9699A". A
+        ' non-numeric code throws from CDbl.
+        Dim StockModelNum As String = CStr(CDbl(UnfinishedModel) - 54) & "99A"
+        ' For this company, offsets 91 to 99 map to named models; 97 and any other value keep the
+        ' default text.
+        If Company = "Ixsara" Then
+            Select Case CDbl(UnfinishedModel) - 54
+                Case 91
+                    StockModelNum = "FR3-S-C"
+                Case 92
+                    StockModelNum = "FR3-M-C"
+                Case 93
+                    StockModelNum = "FR3-SD-C"
+                Case 94
+                    StockModelNum = "FR3-S1-C"
+                Case 95
+                    StockModelNum = "FR3-M1-C"
+                Case 96
+                    StockModelNum = "FR3-MD-C"
+                Case 98
+                    StockModelNum = "FR3-TRI-C"
+                Case 99
+                    StockModelNum = "FR3-QUAD-C"
+            End Select
+        End If
+        Return StockModelNum
+    End Function
+
+    ''' <summary>
+    ''' Writes the 14 header fields one per line and ends with "v1", the terminator ReadHeader
+    ''' expects for this layout.
+    ''' </summary>
+    Public Function BuildHeader() As String
+        Dim Head As String
+        Dim i As Short
+        For i = 0 To 13
+            ' An empty string also compares equal to Nothing in VB, so blank fields are written as
+            ' Chr(26) too.
+            If Header(i) = Nothing Then
+                Head += Chr(26) & vbLf
+            Else
+                Head = Head & Header(i) & vbLf
+            End If
+        Next
+        Head = Head & "v1" & vbLf
+        Return Head
+    End Function
+
+    Public Sub ReadHeader(ByVal TraceFileName As String)
+        Dim HeadReader As StreamReader
+        Dim TraceHead(13) As String
+        Dim Current As String
+        Dim i As Short
+        Dim CurrentLine As String
+        Dim j As Short
+        Dim Terminator As String
+
+        Select Case Path.GetExtension(TraceFileName).ToUpper()
+            Case ".TRC"
+                Try
+                    HeadReader = New StreamReader(TraceFileName)
+                    ' The header block starts two lines after the first line that contains a
+                    ' period.
+                    Do
+                        Current = HeadReader.ReadLine()
+                        If InStr(Current, ".") Then
+                            HeadReader.ReadLine()
+                            HeadReader.ReadLine()
+                            Exit Do
+                        End If
+                    Loop
+
+                    For i = 0 To 13
+                        ' If the file ends inside the header, Header itself is cleared. The
+                        ' terminator then reads as Nothing and matches neither case, so Header
+                        ' stays cleared.
+                        If HeadReader.EndOfStream() = True Then
+                            For j = 0 To 13
+                                Header(j) = ""
+                            Next
+                            Exit For
+                        End If
+
+                        CurrentLine = HeadReader.ReadLine()
+                        ' Chr(26) marks an empty field, the reverse of BuildHeader.
+                        If CurrentLine = Chr(26) Then
+                            TraceHead(i) = ""
+                        Else
+                            TraceHead(i) = CurrentLine
+                        End If
+                    Next
+
+                    ' The line after the 14 fields decides the layout. Any other value leaves
+                    ' Header as it was.
+                    Terminator = HeadReader.ReadLine()
+                    If Terminator = "v1" Then
+                        ' Header must already hold at least 14 elements for CopyTo to succeed.
+                        TraceHead.CopyTo(Header, 0)
+                    ElseIf Terminator = "Header" Then
+                        'Conversion from Old Trace Header Format
+                        Header(0) = TraceHead(7)
+                        ' Older files store the same 14 fields in a different order; this maps
+                        ' each old position to its current slot.
+                        Header(1) = TraceHead(13)
+                        Header(2) = TraceHead(12)
+                        Header(3) = TraceHead(11)
+                        Header(4) = TraceHead(3)
+                        Header(5) = TraceHead(1)
+                        Header(6) = TraceHead(10)
+                        Header(7) = TraceHead(6)
+                        Header(8) = TraceHead(0)
+                        Header(9) = TraceHead(5)
+                        Header(10) = TraceHead(4)
+                        Header(11) = TraceHead(8)
+                        Header(12) = TraceHead(9)
+                        Header(13) = TraceHead(2)
+                    End If
+
+                    HeadReader.Close()
+                    HeadReader.Dispose()
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message)
+                End Try
+            ' Other extensions leave Header untouched.
+            Case ".SOR"
+                Dim sortmp As New clsTelcordiaFile
+                sortmp.loadTelcordiaTrace(TraceFileName, 6)
+        End Select
+
+
+    End Sub
+
+
+    Private Sub PrintToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripButton.Click
+        If TraceCount() = 0 Then
+            MessageBox.Show("No Trace is Loaded")
+            Exit Sub
+        End If
+
+        ' The toolbar prints straight to the default printer with no dialog.
+        PrintOTDR()
+    End Sub
+
+    Private Sub PrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripMenuItem.Click
+        If TraceCount() = 0 Then
+            MessageBox.Show("No Trace is Loaded")
+            Exit Sub
+        End If
+
+        If PrintDialog1.ShowDialog() <> Windows.Forms.DialogResult.Cancel Then
+            ' The chosen printer settings are applied only when the dialog is not cancelled.
+            PrintOTDR(True, PrintDialog1.PrinterSettings)
+        End If
+    End Sub
+
+    Private Sub tsbPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbPreview.Click
+        PrintPreviewOTDR()
+    End Sub
+
+    Private Sub PrintPreviewToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewToolStripMenuItem.Click
+        PrintPreviewOTDR()
+    End Sub
+
+    Private Sub PrintPreviewOTDR()
+        If TraceCount() = 0 Then
+            MessageBox.Show("No Trace is Loaded")
+            Exit Sub
+        End If
+        Dim PrtOTDR As New clsPrintOTDR
+        PrintPreviewDialog1.Document = PrtOTDR.printdocument1
+        PrintPreviewDialog1.ShowDialog()
+        ' ShowDialog is modal, so the document is disposed only after the preview window closes.
+        PrtOTDR.printdocument1.Dispose()
+    End Sub
+
+    Private Sub PrintOTDR(Optional ByVal DifferentSettings As Boolean = False, Optional ByVal PrintSettings As System.Drawing.Printing.PrinterSettings = Nothing)
+        Dim PrtOTDR As New clsPrintOTDR
+        If DifferentSettings = True Then
+            ' PrintSettings is used only when DifferentSettings is True; otherwise the document
+            ' keeps its own settings.
+            PrtOTDR.printdocument1.PrinterSettings = PrintSettings
+        End If
+        PrtOTDR.printdocument1.Print()
+        PrtOTDR.printdocument1.Dispose()
+    End Sub
+
+
+End Class

@@ -1,0 +1,52 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents SaveTraceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveListAsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PrintToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PrintPreviewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContentsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SerialPortNameToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmbComPort As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
+    Friend WithEvents ImageListRed As System.Windows.Forms.ImageList
+    Friend WithEvents ImageListGreen As System.Windows.Forms.ImageList
+    Friend WithEvents ImageListBrown As System.Windows.Forms.ImageList
+    Friend WithEvents ImageListPurple As System.Windows.Forms.ImageList
+    Friend WithEvents tsbOffset As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents txtTraceOffset As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LoadTraceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SaveTraceAsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbUnit As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents btnKm As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnKf As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbZoom As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents btn1x As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btn2x As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btn4x As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btn8x As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EndList As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader9 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader10 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader11 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader12 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader13 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents MakePrimaryTraceContextMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LoadTraceFromFileContextMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LoadTraceFromInstrumentContextMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RenameTraceContextMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopyToListContextMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class
