@@ -449,7 +449,8 @@ Partial Public Class frmMain
 
 #Region "EventList"
     Private Sub EventList_ColumnWidthChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnWidthChangedEventArgs) Handles EventList.ColumnWidthChanged
-        EndList.Columns(e.ColumnIndex).Width = EventList.Columns(e.ColumnIndex).Width
+        ' Mono raises this while InitializeComponent sets the widths, before EndList has columns.
+        If e.ColumnIndex < EndList.Columns.Count Then EndList.Columns(e.ColumnIndex).Width = EventList.Columns(e.ColumnIndex).Width
     End Sub
 
     Private Sub EventList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles EventList.KeyDown

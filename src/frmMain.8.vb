@@ -85,6 +85,134 @@ Partial Public Class frmMain
         SaveTraceList(False)
     End Sub
 
+    ''' <summary>
+    ''' Writes TraceListFileName, one trace file name per line. With AskForName the list is first
+    ''' saved under a new name chosen with SaveFileDialog1, which becomes the current list.
+    ''' </summary>
+    Public Sub SaveTraceList(ByVal AskForName As Boolean)
+        If AskForName Then
+            Dim NewList As String = AskForTraceListName()
+            If NewList = Nothing Then Exit Sub
+            SaveTraceListAs(NewList)
+        End If
+        WriteTraceList(TraceListFileName, TraceList.Items)
+    End Sub
+
+    ''' <summary>
+    ''' Copies the list's traces into the folder of NewList, which becomes the current list; traces
+    ''' on the graph follow their files.
+    ''' </summary>
+    Public Sub SaveTraceListAs(ByVal NewList As String)
+        CopyTracesToList(TraceList.Items, NewList)
+        Dim NewDirectory As String = ListDirectory(NewList)
+        Dim cnt As Int16
+        For cnt = 0 To 4
+            If TraceInfo(cnt, 0) <> "" AndAlso TraceInfo(cnt, 0).StartsWith(TraceListDirectory) Then
+                Dim NewFile As String = NewDirectory & TraceInfo(cnt, 0).Substring(TraceListDirectory.Length)
+                zg1.GraphPane.CurveList(TraceInfo(cnt, 0)).Label.Text = NewFile
+                TraceInfo(cnt, 0) = NewFile
+            End If
+        Next
+        SetTraceListName(NewList)
+    End Sub
+
+    ''' <summary>
+    ''' Makes ListFile the current list: its name, its trace folder and the column header.
+    ''' </summary>
+    Private Sub SetTraceListName(ByVal ListFile As String)
+        TraceListFileName = ListFile
+        TraceListDirectory = ListDirectory(ListFile)
+        TraceList.Columns(0).Text = "Trace List: " & Path.GetFileNameWithoutExtension(ListFile)
+    End Sub
+
+    ''' <summary>
+    ''' Returns the .trl name chosen in SaveFileDialog1, or Nothing when cancelled.
+    ''' </summary>
+    Private Function AskForTraceListName() As String
+        SaveFileDialog1.Filter = "Trace Lists (*.trl)|*.trl"
+        SaveFileDialog1.FileName = ""
+        If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.Cancel Then Return Nothing
+        Return SaveFileDialog1.FileName
+    End Function
+
+    ''' <summary>
+    ''' The trace folder of a list sits beside the list file, is named after it and ends with a
+    ''' backslash, as frmMain_Load sets it.
+    ''' </summary>
+    Private Function ListDirectory(ByVal ListFile As String) As String
+        Return Path.GetDirectoryName(ListFile) & "\" & Path.GetFileNameWithoutExtension(ListFile) & "\"
+    End Function
+
+    Private Sub WriteTraceList(ByVal ListFile As String, ByVal Items As IEnumerable)
+        Dim ListWriter As New StreamWriter(ListFile, False)
+        For Each Item As ListViewItem In Items
+            ListWriter.WriteLine(Item.Text)
+        Next
+        ListWriter.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Copies the traces' files into the folder of NewList and writes NewList naming them.
+    ''' </summary>
+    Public Sub CopyTracesToList(ByVal Items As IEnumerable, ByVal NewList As String)
+        Dim NewDirectory As String = ListDirectory(NewList)
+        If Not Directory.Exists(NewDirectory) Then Directory.CreateDirectory(NewDirectory)
+        If NewDirectory <> TraceListDirectory Then
+            For Each Item As ListViewItem In Items
+                File.Copy(TraceListDirectory & Item.Text, NewDirectory & Item.Text, True)
+            Next
+        End If
+        WriteTraceList(NewList, Items)
+    End Sub
+
+    ''' <summary>
+    ''' Takes the selected trace off the graph. A removed primary trace hands over to another trace
+    ''' on the graph; with none left the view returns to its empty state.
+    ''' </summary>
+    Public Sub RemoveTraceFromGraph()
+        Dim CurTrace As String = TraceListDirectory & TraceList.SelectedItems(0).Text
+        Dim Cnt, j As Int16
+        For Cnt = 0 To 4
+            If TraceInfo(Cnt, 0) = CurTrace Then
+                ' The new primary is set while the old curve still exists, as ChangePrimaryTrace
+                ' reads the cursor positions from it.
+                If Cnt = PrimaryTraceIndex Then
+                    For j = 0 To 4
+                        If j <> Cnt And TraceInfo(j, 0) <> "" Then
+                            ChangePrimaryTrace(j)
+                            Exit For
+                        End If
+                    Next
+                End If
+                zg1.GraphPane.CurveList.Remove(zg1.GraphPane.CurveList(CurTrace))
+                ClearTraceInfo(Cnt)
+                Exit For
+            End If
+        Next
+        If TraceCount() = 0 Then
+            ClearEventList()
+            For Each Curve As String In New String() {"EventMarkerType0", "EventMarkerType1", "EventMarkerType2", "SpliceCurve1", "SpliceCurve2"}
+                If zg1.GraphPane.CurveList(Curve) IsNot Nothing Then zg1.GraphPane.CurveList(Curve).Clear()
+            Next
+            tsbHeader.Enabled = False
+            ChangeZoomFactor()
+            DoZoom()
+            ScaleCursors()
+        End If
+        SetTraceImages()
+        zg1.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' The selected traces leave the list and the graph; their files stay on disk.
+    ''' </summary>
+    Public Sub RemoveTraceFromList()
+        Do While TraceList.SelectedItems.Count > 0
+            RemoveTraceFromGraph()
+            TraceList.SelectedItems(0).Remove()
+        Loop
+    End Sub
+
     Private Function GetModelNumber(ByVal UnfinishedModel As String) As String
         ' Default model text is the code minus 54 plus "99A", e.g. "150" gives 96 and "9699A". A
         ' non-numeric code throws from CDbl.
