@@ -195,6 +195,8 @@ Partial Public Class frmMain
                 If zg1.GraphPane.CurveList(Curve) IsNot Nothing Then zg1.GraphPane.CurveList(Curve).Clear()
             Next
             tsbHeader.Enabled = False
+            ' The next trace loaded takes slot 0, where ChangePrimaryTrace looks for the old primary.
+            PrimaryTraceIndex = 0
             ChangeZoomFactor()
             DoZoom()
             ScaleCursors()
@@ -400,5 +402,156 @@ Partial Public Class frmMain
         PrtOTDR.printdocument1.Dispose()
     End Sub
 
+
+#Region "Trace Files and Trace Lists"
+    Private Sub OpenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click, OpenToolStripButton.Click, LoadTraceFromFileContextMenuItem.Click
+        OpenFileDialog1.Filter = "Traces and Trace Lists (*.trc;*.sor;*.trl)|*.trc;*.sor;*.trl|Traces (*.trc;*.sor)|*.trc;*.sor|Trace Lists (*.trl)|*.trl"
+        OpenFileDialog1.Multiselect = True
+        OpenFileDialog1.FileName = ""
+        If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
+        OpenFiles(OpenFileDialog1.FileNames)
+    End Sub
+
+    ''' <summary>
+    ''' A .trl replaces the current list. Trace files are copied into the list's folder, added to
+    ''' the list and put on the graph while it has room.
+    ''' </summary>
+    Public Sub OpenFiles(ByVal FileNames() As String)
+        If FileNames.Length = 0 Then Exit Sub
+        If Path.GetExtension(FileNames(0)).ToUpper() = ".TRL" Then
+            OpenTraceList(FileNames(0))
+            Exit Sub
+        End If
+        If TraceList.Items.Count > 0 Then
+            ' Yes adds to the current list, No starts an empty default list.
+            Select Case dialogAddToTracelist.ShowDialog()
+                Case Windows.Forms.DialogResult.Cancel
+                    Exit Sub
+                Case Windows.Forms.DialogResult.No
+                    NewTraceList(DefaultTraceList)
+            End Select
+        End If
+        If Not Directory.Exists(TraceListDirectory) Then Directory.CreateDirectory(TraceListDirectory)
+        For Each FileName As String In FileNames
+            Dim NewFile As String = TraceListDirectory & Path.GetFileName(FileName)
+            If Path.GetFullPath(NewFile) <> Path.GetFullPath(FileName) Then File.Copy(FileName, NewFile, True)
+            If TraceList.Items.Count = 0 OrElse TraceList.FindItemWithText(Path.GetFileName(FileName), False, 0, False) Is Nothing Then
+                TraceList.Items.Add(Path.GetFileName(FileName))
+                If TraceCount() < 5 Then LoadTraceToGraph(NewFile)
+            End If
+        Next
+        SetTraceImages()
+        SaveTraceList(False)
+    End Sub
+
+    ''' <summary>
+    ''' Opens ListFile in place of the current list; its traces are not put on the graph.
+    ''' </summary>
+    Public Sub OpenTraceList(ByVal ListFile As String)
+        NewTraceList(ListFile)
+        For Each TraceName As String In File.ReadAllLines(ListFile)
+            If TraceName <> "" Then TraceList.Items.Add(TraceName)
+        Next
+        SetTraceImages()
+    End Sub
+
+    ''' <summary>
+    ''' Empties the graph, its trace slots and the list, and makes ListFile the current list.
+    ''' </summary>
+    Private Sub NewTraceList(ByVal ListFile As String)
+        For Each Item As ListViewItem In TraceList.Items
+            Item.Selected = True
+        Next
+        RemoveTraceFromList()
+        SetTraceListName(ListFile)
+    End Sub
+
+    Private Sub MakePrimaryTraceContextMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MakePrimaryTraceContextMenuItem.Click
+        If TraceList.SelectedItems.Count = 0 Then Exit Sub
+        Dim CurTrace As String = TraceListDirectory & TraceList.SelectedItems(0).Text
+        Dim Cnt As Int16
+        For Cnt = 0 To 4
+            If TraceInfo(Cnt, 0) = CurTrace Then
+                ChangePrimaryTrace(Cnt)
+                Exit Sub
+            End If
+        Next
+        LoadTraceToGraph(CurTrace, True)
+    End Sub
+
+    Private Sub SaveTraceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveTraceToolStripMenuItem.Click, SaveTraceToolStripButton.Click
+        SaveTrace(TraceInfo(PrimaryTraceIndex, 0))
+    End Sub
+
+    Private Sub SaveTraceAsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveTraceAsToolStripMenuItem.Click
+        If TraceCount() = 0 Then
+            MessageBox.Show("No Trace is Loaded")
+            Exit Sub
+        End If
+        SaveFileDialog1.Filter = "Trace Files (*.trc)|*.trc|Telcordia Files (*.sor)|*.sor"
+        SaveFileDialog1.FileName = ""
+        If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
+        SaveTraceAs(SaveFileDialog1.FileName)
+    End Sub
+
+    ''' <summary>
+    ''' A .sor name exports the primary trace in Telcordia format; any other name gets SaveTrace.
+    ''' </summary>
+    Public Sub SaveTraceAs(ByVal SaveFileName As String)
+        If Path.GetExtension(SaveFileName).ToUpper() = ".SOR" Then
+            Dim Telc As New clsTelcordiaFile
+            Telc.SaveTelcordiaFile(SaveFileName)
+        Else
+            SaveTrace(SaveFileName)
+        End If
+    End Sub
+
+    Private Sub SaveListAsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveListAsToolStripMenuItem.Click
+        SaveTraceList(True)
+    End Sub
+
+    Private Sub CopyToListContextMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyToListContextMenuItem.Click
+        If TraceList.SelectedItems.Count = 0 Then Exit Sub
+        Dim NewList As String = AskForTraceListName()
+        If NewList = Nothing Then Exit Sub
+        CopyTracesToList(TraceList.SelectedItems, NewList)
+    End Sub
+
+    Private Sub RemoveTraceFromListContextMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveTraceFromListContextMenuItem.Click
+        RemoveTraceFromList()
+        SaveTraceList(False)
+    End Sub
+
+    Private Sub TraceList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TraceList.KeyDown
+        If e.KeyCode = Keys.Delete Then
+            RemoveTraceFromList()
+            SaveTraceList(False)
+        End If
+    End Sub
+
+    Private Sub DeleteTraceContextMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteTraceContextMenuItem.Click
+        DeleteTraceFiles()
+    End Sub
+
+    Private Sub RenameTraceContextMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RenameTraceContextMenuItem.Click
+        If TraceList.SelectedItems.Count = 0 Then Exit Sub
+        TraceList.SelectedItems(0).BeginEdit()
+    End Sub
+
+    Private Sub MassRenameTraceContextMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MassRenameTraceContextMenuItem.Click
+        frmMassRename.ShowDialog()
+    End Sub
+
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+        Me.Close()
+    End Sub
+
+    Private Sub ChangeDefaultDirectoryToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChangeDefaultDirectoryToolStripMenuItem.Click
+        If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
+        My.Settings.DefaultDirectory = FolderBrowserDialog1.SelectedPath
+        SaveFileDialog1.InitialDirectory = FolderBrowserDialog1.SelectedPath
+        OpenFileDialog1.InitialDirectory = FolderBrowserDialog1.SelectedPath
+    End Sub
+#End Region
 
 End Class
