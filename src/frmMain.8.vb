@@ -74,7 +74,8 @@ Partial Public Class frmMain
         For i = 0 To CShort(TraceList.SelectedItems.Count - 1)
             Try
                 TraceFileName = TraceListDirectory & TraceList.Items(TraceList.SelectedItems(i).Index).Text
-                My.Computer.FileSystem.DeleteFile(TraceFileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                ' The overload with UICancelOption is named: Mono's three-argument one deletes a directory.
+                My.Computer.FileSystem.DeleteFile(TraceFileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin, FileIO.UICancelOption.ThrowException)
             Catch ex As Exception
                 MessageBox.Show(ex.Message())
             End Try
