@@ -472,4 +472,178 @@ Partial Public Class frmMain
     End Function
 #End Region
 
+#Region "Trace View Controls"
+    Private Sub tsbDropDown_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbIOR.Click, tsbLossMode.Click, tsbEventSensitivity.Click, tsbOffset.Click, tsbUnit.Click, tsbZoom.Click, tsbIOR.MouseEnter, tsbLossMode.MouseEnter, tsbEventSensitivity.MouseEnter, tsbOffset.MouseEnter, tsbUnit.MouseEnter, tsbZoom.MouseEnter
+        CType(sender, ToolStripDropDownItem).ShowDropDown()
+    End Sub
+
+    'A new IOR rescales the primary trace's distances, which go with 1.5 / IOR as LoadTrace computes them
+    Private Sub IORbox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles IORbox.KeyDown
+        If e.KeyCode <> Keys.Enter Or TraceCount() = 0 Then Exit Sub
+        If Not IsNumeric(IORbox.Text) OrElse CSng(IORbox.Text) <= 0 Then
+            IORbox.Text = TraceInfo(PrimaryTraceIndex, 1)
+            Exit Sub
+        End If
+        Dim Scale As Single = CSng(TraceInfo(PrimaryTraceIndex, 1)) / CSng(IORbox.Text)
+        For Each Point As PointPair In CType(zg1.GraphPane.CurveList(TraceInfo(PrimaryTraceIndex, 0)).Points, PointPairList)
+            Point.X *= Scale
+        Next
+        ' SaveTrace writes this text as the IOR line, which LoadTrace finds by its period.
+        TraceInfo(PrimaryTraceIndex, 1) = Format(CSng(IORbox.Text), "0.0000")
+        IORbox.Text = TraceInfo(PrimaryTraceIndex, 1)
+        AnalyzeTrace()
+        DoZoom()
+        zg1.Invalidate()
+    End Sub
+
+    'The primary curve moves by the new offset less the old one
+    Private Sub txtTraceOffset_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTraceOffset.KeyDown
+        If e.KeyCode <> Keys.Enter Or TraceCount() = 0 Then Exit Sub
+        If Not IsNumeric(txtTraceOffset.Text) Then
+            txtTraceOffset.Text = CSng(TraceInfo(PrimaryTraceIndex, 7))
+            Exit Sub
+        End If
+        Dim Shift As Single = CSng(txtTraceOffset.Text) - CSng(TraceInfo(PrimaryTraceIndex, 7))
+        For Each Point As PointPair In CType(zg1.GraphPane.CurveList(TraceInfo(PrimaryTraceIndex, 0)).Points, PointPairList)
+            Point.Y += Shift
+        Next
+        TraceInfo(PrimaryTraceIndex, 7) = CSng(txtTraceOffset.Text)
+        AnalyzeTrace()
+        DoZoom()
+        zg1.Invalidate()
+    End Sub
+
+    Private Sub btnLoss_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLoss2pt.Click, btnLossdBKm.Click, btnLossSplice.Click
+        btnLoss2pt.Checked = sender Is btnLoss2pt
+        btnLossdBKm.Checked = sender Is btnLossdBKm
+        btnLossSplice.Checked = sender Is btnLossSplice
+        Select Case True
+            Case btnLoss2pt.Checked : LossMode = 1
+            Case btnLossdBKm.Checked : LossMode = 2
+            Case Else : LossMode = 3
+        End Select
+        ' SpliceLoss shows the splice curves in mode 3; the other modes hide them.
+        If LossMode <> 3 And TraceCount() <> 0 Then
+            zg1.GraphPane.CurveList.Item("SpliceCurve1").IsVisible = False
+            zg1.GraphPane.CurveList.Item("SpliceCurve2").IsVisible = False
+        End If
+        ScaleCursors()
+        zg1.Invalidate()
+    End Sub
+
+    Private Sub sens_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles sensHigh.Click, sensMed.Click, sensLow.Click
+        sensHigh.Checked = sender Is sensHigh
+        sensMed.Checked = sender Is sensMed
+        sensLow.Checked = sender Is sensLow
+        Select Case True
+            Case sensHigh.Checked : EventSensitivity = "High"
+            Case sensMed.Checked : EventSensitivity = "Med"
+            Case Else : EventSensitivity = "Low"
+        End Select
+        AnalyzeTrace()
+        ScaleCursors()
+        zg1.Invalidate()
+    End Sub
+
+    'Km or Kf: every trace on the graph is rescaled by the new DistanceFactor over the old one
+    Private Sub btnUnit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnKm.Click, btnKf.Click
+        btnKm.Checked = sender Is btnKm
+        btnKf.Checked = sender Is btnKf
+        Dim NewFactor As Single = 1.0!
+        Unit = " Km"
+        If btnKf.Checked Then
+            NewFactor = 3.28084
+            Unit = " Kf"
+        End If
+        Dim Cnt As Int16
+        For Cnt = 0 To 4
+            If TraceInfo(Cnt, 0) <> "" Then
+                For Each Point As PointPair In CType(zg1.GraphPane.CurveList(TraceInfo(Cnt, 0)).Points, PointPairList)
+                    Point.X *= NewFactor / DistanceFactor
+                Next
+            End If
+        Next
+        DistanceFactor = NewFactor
+        EventList.Columns(4).Text = "dB/" & Strings.Right(Unit, 2) & " Loss"
+        ChangeZoomFactor()
+        AnalyzeTrace()
+        DoZoom()
+        zg1.Invalidate()
+    End Sub
+
+    Private Sub btnZoom_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn1x.Click, btn2x.Click, btn4x.Click, btn8x.Click
+        Select Case True
+            Case sender Is btn1x : ChangeZoom(1)
+            Case sender Is btn2x : ChangeZoom(2)
+            Case sender Is btn4x : ChangeZoom(4)
+            Case sender Is btn8x : ChangeZoom(8)
+        End Select
+    End Sub
+
+    Private Sub tsbChangeCursor_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbChangeCursor.Click
+        ChangeActiveCursor()
+    End Sub
+
+    'Puts A at a quarter and B at three quarters of the distance range on screen
+    Private Sub btnBringCursorsToScreen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnBringCursorsToScreen.Click
+        If TraceCount() = 0 Then Exit Sub
+        With zg1.GraphPane.XAxis.Scale
+            Aindex = SnapIndex("A", .Min + (.Max - .Min) / 4)
+            Bindex = SnapIndex("B", .Max - (.Max - .Min) / 4)
+        End With
+        ScaleCursors()
+        zg1.Invalidate()
+    End Sub
+
+    Private Sub tsbHeader_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbHeader.Click
+        ShowHeader(TraceInfo(PrimaryTraceIndex, 0))
+    End Sub
+
+    Private Sub ShowHeaderContextMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowHeaderContextMenuItem.Click
+        If TraceList.SelectedItems.Count = 0 Then Exit Sub
+        ShowHeader(TraceListDirectory & TraceList.SelectedItems(0).Text)
+    End Sub
+
+    'The header fields under the labels clsPrintOTDR.DrawHeader prints
+    Private Sub ShowHeader(ByVal TraceFileName As String)
+        ReadHeader(TraceFileName)
+        MessageBox.Show("Job Number/Description: " & Header(0) & vbLf & "Company Name: " & Header(1) & vbLf & _
+            "Customer: " & Header(3) & vbLf & "Test Date: " & Header(2) & vbLf & "Operator: " & Header(6) & vbLf & _
+            "Model Number: " & Header(5) & vbLf & "Fiber Type: " & Header(9) & vbLf & "Serial Number: " & Header(4) & vbLf & _
+            "Cable Type: " & Header(10) & vbLf & "Cable ID: " & Header(7) & vbLf & "Location From: " & Header(11) & vbLf & _
+            "Fiber ID: " & Header(8) & vbLf & "Location To: " & Header(12) & vbLf & "Notes: " & Header(13), Path.GetFileName(TraceFileName))
+    End Sub
+
+    Private Sub RemoveEventContextMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles RemoveEventContextMenuItem.Click
+        DeleteEvents()
+    End Sub
+
+    Private Sub AddEventContextMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddEventContextMenuItem.Click
+        If TraceCount() = 0 Then Exit Sub
+        frmAddEvent.ShowDialog()
+    End Sub
+
+    Private Sub ModifyEventContextMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ModifyEventContextMenuItem.Click
+        If EventList.SelectedItems.Count = 0 Then Exit Sub
+        ' AddEvent deletes the selected event first while this is set.
+        ModifyingEvent = True
+        frmAddEvent.ShowDialog()
+        ModifyingEvent = False
+    End Sub
+
+    Private Sub MarkAsEndContextMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MarkAsEndContextMenuItem.Click
+        If EventList.SelectedItems.Count = 0 Then Exit Sub
+        EndEvent = EventList.SelectedItems(0).Text
+        MarkEnd()
+    End Sub
+
+    Private Sub ContentsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ContentsToolStripMenuItem.Click, HelpToolStripButton.Click
+        Help.ShowHelp(Me, HelpFile)
+    End Sub
+
+    Private Sub AboutToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click
+        MessageBox.Show(My.Application.Info.Title & vbLf & "Version " & My.Application.Info.Version.ToString(), "About " & My.Application.Info.Title)
+    End Sub
+#End Region
+
 End Class

@@ -3,10 +3,6 @@ Imports System.Reflection
 ''' <summary>The start, the trace list file and taking traces off the graph and the list.</summary>
 Public Class TraceListTests
 
-    Private Shared Function Readouts(ByVal F As EvvaZo.frmMain) As String()
-        Return F.zg1.GraphPane.GraphObjList.OfType(Of ZedGraph.TextObj)().Select(Function(t) t.Text).ToArray()
-    End Function
-
     <Fact>
     Public Sub MainFormLoadsWithTheDefaultList()
         Ui.Run(Sub()
@@ -14,7 +10,7 @@ Public Class TraceListTests
                    Dim F As EvvaZo.frmMain = Main
                    Assert.Equal("Trace List: Default", F.TraceList.Columns(0).Text)
                    Assert.True(Directory.Exists(EvvaZo.My.MySettings.Default.DefaultDirectory))
-                   Assert.Contains(Readouts(F), Function(t) t.StartsWith("A = 0.440 Km"))
+                   Assert.Contains(Readouts(), Function(t) t.StartsWith("A = 0.440 Km"))
                End Sub)
     End Sub
 
@@ -54,7 +50,7 @@ Public Class TraceListTests
                    Main.RemoveTraceFromGraph()
                    Assert.Equal(0, Main.EventList.Items.Count)
                    Assert.Equal(0, Main.EndList.Items.Count)
-                   Assert.Contains(Readouts(Main), Function(t) t.StartsWith("A-B Loss = N/A"))
+                   Assert.Contains(Readouts(), Function(t) t.StartsWith("A-B Loss = N/A"))
                    Assert.Equal({10, 10}, Main.TraceList.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex))
                End Sub)
     End Sub

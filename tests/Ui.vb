@@ -42,6 +42,11 @@ Public Module Ui
         End Get
     End Property
 
+    ''' <summary>The texts drawn on the graph: the cursor and trace read-outs and the cursor labels.</summary>
+    Public Function Readouts() As String()
+        Return Main.zg1.GraphPane.GraphObjList.OfType(Of ZedGraph.TextObj)().Select(Function(t) t.Text).ToArray()
+    End Function
+
     ''' <summary>Opens a new empty trace list in a folder of its own and returns that folder.</summary>
     Public Function Fresh() As String
         Folder = Path.Combine(Path.GetTempPath(), "evvazo-" & Guid.NewGuid().ToString("N"))
