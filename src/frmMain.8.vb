@@ -555,4 +555,109 @@ Partial Public Class frmMain
     End Sub
 #End Region
 
+#Region "RS232"
+    Private Sub SerialPortNameToolStripMenuItem_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles SerialPortNameToolStripMenuItem.DropDownOpening
+        Dim Port As String = ComPort
+        cmbComPort.Items.Clear()
+        cmbComPort.Items.AddRange(IO.Ports.SerialPort.GetPortNames())
+        cmbComPort.Text = Port
+    End Sub
+
+    'A port chosen from the list or typed in
+    Private Sub cmbComPort_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbComPort.TextChanged
+        ComPort = cmbComPort.Text
+    End Sub
+
+    Private Sub tsbRS232_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbRS232.Click, LoadTraceToolStripMenuItem.Click, LoadTraceFromInstrumentContextMenuItem.Click
+        Try
+            SerialPort1.PortName = ComPort
+            SerialPort1.Open()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            Exit Sub
+        End Try
+        ' frmProgressBar starts the worker once the instrument sends, and closes when it is done.
+        frmProgressBar.ShowDialog()
+        frmProgressBar.Dispose()
+        SerialPort1.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Returns Folder &amp; Name &amp; Suffix &amp; Extension, the suffix counting up from the last one used
+    ''' until neither a file nor a folder has that name.
+    ''' </summary>
+    Private Function FreeName(ByVal Folder As String, ByVal Name As String, ByVal Extension As String, ByRef Suffix As String) As String
+        Do While File.Exists(Folder & Name & Suffix & Extension) Or Directory.Exists(Folder & Name & Suffix)
+            Suffix = "_" & (Val(Mid(Suffix, 2)) + 1)
+        Loop
+        Return Folder & Name & Suffix & Extension
+    End Function
+
+    ''' <summary>
+    ''' Reads the instrument's switch value, then each trace's opening lines up to the model code
+    ''' and prescan mode, and saves each as a .trc with a new header. Send One saves into the
+    ''' current list's folder; Send All into a new list in the default folder. A read timeout ends
+    ''' the download.
+    ''' </summary>
+    Private Sub BackgroundWorkerRS232_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorkerRS232.DoWork
+        Dim Saved As New List(Of String)
+        Dim Folder As String = TraceListDirectory
+        Dim DumpAll As Boolean
+        Dim Line As String
+        Dim TraceText As New StringBuilder
+        e.Result = Saved
+        Try
+            DumpAll = GetSWversionOrDumpall(CShort(SerialPort1.ReadLine().Trim()), True)
+            If DumpAll Then
+                Dim DumpList As String = FreeName(My.Settings.DefaultDirectory & "\", "Dump", ".trl", DumpSuffix)
+                Folder = ListDirectory(DumpList)
+                TraceListDumpFile = New StreamWriter(DumpList)
+                e.Result = DumpList
+            End If
+            If Not Directory.Exists(Folder) Then Directory.CreateDirectory(Folder)
+            Do Until RS232Cancelled
+                Line = SerialPort1.ReadLine().Trim()
+                TraceText.AppendLine(Line)
+                If InStr(Line, ".") Then
+                    ' The IOR line is followed by the model code and the prescan mode.
+                    Dim Para3 As String = SerialPort1.ReadLine().Trim()
+                    TraceText.AppendLine(Para3)
+                    TraceText.AppendLine(SerialPort1.ReadLine().Trim())
+                    Array.Clear(Header, 0, Header.Length)
+                    Header(2) = Date.Today.ToShortDateString()
+                    Header(5) = GetModelNumber(Para3)
+                    Dim TraceFile As String = FreeName(Folder, "Trace", ".trc", SingleSuffix)
+                    File.WriteAllText(TraceFile, TraceText.ToString() & BuildHeader())
+                    TraceText.Length = 0
+                    Saved.Add(TraceFile)
+                    If DumpAll Then TraceListDumpFile.WriteLine(Path.GetFileName(TraceFile))
+                End If
+            Loop
+        Catch ex As TimeoutException
+            ' Nothing arrived within SerialPort1.ReadTimeout: the instrument has sent everything.
+        End Try
+    End Sub
+
+    Private Sub BackgroundWorkerRS232_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorkerRS232.RunWorkerCompleted
+        ' frmProgressBar closes on its next tick.
+        RS232Cancelled = True
+        Try
+            TraceListDumpFile.Close()
+        Catch ex As Exception
+        End Try
+        If e.Error IsNot Nothing Then
+            MessageBox.Show(e.Error.Message)
+        ElseIf TypeOf e.Result Is String Then
+            OpenTraceList(e.Result)
+        Else
+            For Each TraceFile As String In e.Result
+                TraceList.Items.Add(Path.GetFileName(TraceFile))
+                If TraceCount() < 5 Then LoadTraceToGraph(TraceFile)
+            Next
+            SetTraceImages()
+            SaveTraceList(False)
+        End If
+    End Sub
+#End Region
+
 End Class
