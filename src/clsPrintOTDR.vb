@@ -59,15 +59,12 @@ Public Class clsPrintOTDR
             frmMain.zg1.GraphPane.Legend.IsVisible = True
             frmMain.zg1.Width = 867
             frmMain.zg1.Height = 470
-            ' Order matters: resize and show the legend, copy, then restore the on-screen graph
-            ' before reading the image back. Clearing first means GetImage returns this copy. The
-            ' user's clipboard contents are replaced.
-            Clipboard.Clear()
-            frmMain.zg1.Copy(False)
+            ' Order matters: resize and show the legend, take the image, then restore the
+            ' on-screen graph. The image is taken directly, as Mono's clipboard gives no image back.
+            Dim clipboarddata As System.Drawing.Image = frmMain.zg1.GetImage()
             frmMain.zg1.GraphPane.Legend.IsVisible = False
             frmMain.zg1.Width = nWidth
             frmMain.zg1.Height = nHeight
-            Dim clipboarddata As System.Drawing.Image = Clipboard.GetImage
 
             e.Graphics.DrawImage(clipboarddata, e.MarginBounds.Left, nTop, ImageWidth, ImageHeight)
             e.Graphics.DrawRectangle(Pens.Black, e.MarginBounds.Left, nTop, ImageWidth, ImageHeight)
