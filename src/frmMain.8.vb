@@ -94,9 +94,11 @@ Partial Public Class frmMain
         If AskForName Then
             Dim NewList As String = AskForTraceListName()
             If NewList = Nothing Then Exit Sub
+            ' SaveTraceListAs writes the new list file itself.
             SaveTraceListAs(NewList)
+        Else
+            WriteTraceList(TraceListFileName, TraceList.Items)
         End If
-        WriteTraceList(TraceListFileName, TraceList.Items)
     End Sub
 
     ''' <summary>

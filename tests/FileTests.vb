@@ -3,10 +3,6 @@ Imports System.Reflection
 ''' <summary>The File menu, Tools > Change Default Directory and the trace list's menu.</summary>
 Public Class FileTests
 
-    Private Shared Function Items() As String()
-        Return Main.TraceList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
-    End Function
-
     <Fact>
     Public Sub OpenCopiesTracesIntoTheListAndPutsThemOnTheGraph()
         Ui.Run(Sub()

@@ -28,7 +28,7 @@ Public Class TraceListTests
                    Assert.NotNull(Main.zg1.GraphPane.CurveList(Main.TraceInfo(0, 0)))
                    ' A list read back gives the same items.
                    Main.OpenTraceList(Path.Combine(Dir, "Copy.trl"))
-                   Assert.Equal({"a.trc", "b.trc"}, Main.TraceList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                   Assert.Equal({"a.trc", "b.trc"}, Items())
                End Sub)
     End Sub
 
@@ -62,7 +62,7 @@ Public Class TraceListTests
                    Main.OpenFiles({WriteTrace("a.trc"), WriteTrace("b.trc")})
                    Main.TraceList.Items(0).Selected = True
                    Main.RemoveTraceFromList()
-                   Assert.Equal({"b.trc"}, Main.TraceList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                   Assert.Equal({"b.trc"}, Items())
                    Assert.True(File.Exists(Main.TraceListDirectory & "a.trc"))
                    Assert.Null(Main.TraceInfo(0, 0))
                    Assert.Equal(1, Main.PrimaryTraceIndex)

@@ -47,6 +47,11 @@ Public Module Ui
         Return Main.zg1.GraphPane.GraphObjList.OfType(Of ZedGraph.TextObj)().Select(Function(t) t.Text).ToArray()
     End Function
 
+    ''' <summary>The names in the trace list, top to bottom.</summary>
+    Public Function Items() As String()
+        Return Main.TraceList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+    End Function
+
     ''' <summary>Opens a new empty trace list in a folder of its own and returns that folder.</summary>
     Public Function Fresh() As String
         Folder = Path.Combine(Path.GetTempPath(), "evvazo-" & Guid.NewGuid().ToString("N"))
