@@ -193,9 +193,10 @@ Partial Public Class frmMain
                 End If
             End If
         End If
-        ' The unit and port are saved whatever the answer to the prompt.
+        ' The unit, port and baud rate are saved whatever the answer to the prompt.
         My.Settings.DistanceUnit = Unit
         My.Settings.ComPort = ComPort
+        My.Settings.BaudRate = SerialPort1.BaudRate
         My.Settings.Save()
     End Sub
 

@@ -173,9 +173,10 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Read once at construction; DistanceFactor is initialized to 1 independently and is not
-    ''' derived from this value here.
+    ''' derived from this value here. The leading space is put back, as a settings file read
+    ''' back under Mono loses it.
     ''' </summary>
-    Public Unit As String = My.Settings.DistanceUnit
+    Public Unit As String = " " & Trim(My.Settings.DistanceUnit)
 
     Dim LossMode As Short = 1
     Dim dBKmThreshold As Short

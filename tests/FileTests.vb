@@ -189,12 +189,20 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub ExitClosesTheMainForm()
+    Public Sub ExitSavesTheSettingsThatTheNextStartReads()
         Ui.Run(Sub()
                    Fresh()
                    Dim F As EvvaZo.frmMain = Main
+                   F.btnKf.PerformClick()
                    F.ExitToolStripMenuItem.PerformClick()
                    Assert.True(F.IsDisposed)
+                   ' The settings file as the next start reads it.
+                   EvvaZo.My.MySettings.Default.Reload()
+                   Assert.Equal(115200, Main.SerialPort1.BaudRate)
+                   Assert.Equal(" Kf", Main.Unit)
+                   Assert.Equal("dB/Kf Loss", Main.EventList.Columns(4).Text)
+                   Main.btnKm.PerformClick()
+                   EvvaZo.My.MySettings.Default.DistanceUnit = " Km"
                End Sub)
     End Sub
 End Class
