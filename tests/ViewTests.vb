@@ -12,8 +12,9 @@ Public Class ViewTests
         Return Main.zg1.GraphPane.CurveList(Main.TraceInfo(Main.PrimaryTraceIndex, 0)).Points
     End Function
 
-    Private Shared Sub PressEnter(ByVal Handler As String)
-        GetType(EvvaZo.frmMain).GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main, {Nothing, New KeyEventArgs(Keys.Enter)})
+    ''' <summary>Enter in a drop-down's box, as Mono raises it there: the key's release alone.</summary>
+    Private Shared Sub PressEnter(ByVal Box As ToolStripTextBox)
+        GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Box.TextBox, {New KeyEventArgs(Keys.Enter)})
     End Sub
 
     Private Shared Sub LoadOne()
@@ -37,11 +38,11 @@ Public Class ViewTests
                    LoadOne()
                    Dim Last As Double = Points()(Points().Count - 1).X
                    Main.IORbox.Text = "abc"
-                   PressEnter("IORbox_KeyDown")
+                   PressEnter(Main.IORbox)
                    Assert.Equal(Last, Points()(Points().Count - 1).X)
                    Assert.Equal("1.5", Main.IORbox.Text)
                    Main.IORbox.Text = "1.4"
-                   PressEnter("IORbox_KeyDown")
+                   PressEnter(Main.IORbox)
                    Assert.Equal(Last * 1.5 / 1.4, Points()(Points().Count - 1).X, 4)
                    Assert.Equal("1.4000", Main.TraceInfo(0, 1))
                    Assert.Contains(Readouts(), Function(t) t.Contains("IOR = 1.4000"))
@@ -54,10 +55,10 @@ Public Class ViewTests
                    LoadOne()
                    Dim Before As Double() = Enumerable.Range(0, Points().Count).Select(Function(i) Points()(i).Y).ToArray()
                    Main.txtTraceOffset.Text = "x"
-                   PressEnter("txtTraceOffset_KeyDown")
+                   PressEnter(Main.txtTraceOffset)
                    Assert.Equal(Before(100), Points()(100).Y)
                    Main.txtTraceOffset.Text = "2"
-                   PressEnter("txtTraceOffset_KeyDown")
+                   PressEnter(Main.txtTraceOffset)
                    For i As Integer = 0 To Before.Length - 1 Step 97
                        Assert.Equal(Before(i) + 2, Points()(i).Y, 4)
                    Next
