@@ -275,6 +275,7 @@ Partial Public Class frmMain
             Exit Sub
         End Try
         EditedItem.Text = newName
+        SaveTraceList(False)
     End Sub
 
     ''' <summary>

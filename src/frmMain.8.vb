@@ -552,6 +552,7 @@ Partial Public Class frmMain
     Private Sub ChangeDefaultDirectoryToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChangeDefaultDirectoryToolStripMenuItem.Click
         If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
         My.Settings.DefaultDirectory = FolderBrowserDialog1.SelectedPath
+        DefaultTraceList = FolderBrowserDialog1.SelectedPath & "\Default.trl"
         SaveFileDialog1.InitialDirectory = FolderBrowserDialog1.SelectedPath
         OpenFileDialog1.InitialDirectory = FolderBrowserDialog1.SelectedPath
     End Sub
@@ -608,6 +609,8 @@ Partial Public Class frmMain
         Dim Line As String
         Dim TraceText As New StringBuilder
         e.Result = Saved
+        ' A download that frmProgressBar_Load found already running reads and saves nothing.
+        If RS232Cancelled Then Exit Sub
         Try
             DumpAll = GetSWversionOrDumpall(CShort(SerialPort1.ReadLine().Trim()), True)
             If DumpAll Then

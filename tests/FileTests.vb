@@ -141,9 +141,9 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub RenameTraceMovesTheFileAndTheSlot()
+    Public Sub RenameTraceMovesTheFileTheSlotAndTheListEntry()
         Ui.Run(Sub()
-                   Fresh()
+                   Dim Dir As String = Fresh()
                    Main.OpenFiles({WriteTrace("a.trc"), WriteTrace("b.trc")})
                    Main.TraceList.Items(0).Selected = True
                    Main.RenameTraceContextMenuItem.PerformClick()
@@ -152,6 +152,7 @@ Public Class FileTests
                    Assert.Equal({"renamed.trc", "b.trc"}, Items())
                    Assert.True(File.Exists(Main.TraceListDirectory & "renamed.trc"))
                    Assert.Equal(Main.TraceListDirectory & "renamed.trc", Main.TraceInfo(0, 0))
+                   Assert.Equal({"renamed.trc", "b.trc"}, File.ReadAllLines(Path.Combine(Dir, "Test.trl")))
                End Sub)
     End Sub
 
@@ -177,7 +178,7 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub ChangeDefaultDirectoryTakesTheChosenFolder()
+    Public Sub ChangeDefaultDirectoryTakesTheChosenFolderForNewLists()
         Ui.Run(Sub()
                    Dim Dir As String = Fresh()
                    Main.FolderBrowserDialog1.SelectedPath = Dir
@@ -185,6 +186,11 @@ Public Class FileTests
                    Main.ChangeDefaultDirectoryToolStripMenuItem.PerformClick()
                    Assert.Equal(Dir, EvvaZo.My.MySettings.Default.DefaultDirectory)
                    Assert.Equal(Dir, Main.OpenFileDialog1.InitialDirectory)
+                   Main.OpenFiles({WriteTrace("a.trc")})
+                   Answer(DialogResult.No)
+                   Main.OpenFiles({WriteTrace("b.trc")})
+                   Assert.Equal({"b.trc"}, File.ReadAllLines(Path.Combine(Dir, "Default.trl")))
+                   Assert.True(File.Exists(Path.Combine(Dir, "Default", "b.trc")))
                End Sub)
     End Sub
 

@@ -50,6 +50,40 @@ Public Class InstrumentTests
     End Sub
 
     <Fact>
+    Public Sub ADownloadStartedBeforeTheDialogOnlyWarnsAndSavesNothing()
+        Ui.Run(Sub()
+                   Dim Dir As String = Fresh()
+                   ' A line of its own, which the instrument is left sending on; blank lines, so
+                   ' that a read in the middle of the stream finds no number.
+                   Dim Busy As String = Line & "-busy"
+                   Process.Start("bash", Stub & " start " & Busy).WaitForExit()
+                   Dim Stream As String = Path.Combine(Dir, "stream.trc")
+                   File.WriteAllLines(Stream, Enumerable.Repeat("", 100000))
+                   Process.Start("bash", Stub & " send " & Busy & " " & Stream)
+                   Threading.Thread.Sleep(500)
+                   Dim Messages As New List(Of Form)
+                   Dim Tick As New System.Windows.Forms.Timer With {.Interval = 100}
+                   AddHandler Tick.Tick, Sub()
+                                             For Each F As Form In Application.OpenForms
+                                                 If F.Modal AndAlso TypeOf F IsNot EvvaZo.frmProgressBar AndAlso Not Messages.Contains(F) Then
+                                                     Messages.Add(F)
+                                                     F.DialogResult = DialogResult.OK
+                                                     Exit For
+                                                 End If
+                                             Next
+                                         End Sub
+                   Tick.Start()
+                   Main.cmbComPort.Text = Path.Combine(Busy, "program")
+                   Main.tsbRS232.PerformClick()
+                   Tick.Dispose()
+                   Process.Start("pkill", "-f " & Stream).WaitForExit()
+                   Assert.Equal(1, Messages.Count)
+                   Assert.Equal(0, Main.TraceList.Items.Count)
+                   Assert.Empty(Directory.GetFiles(Dir, "Trace*.trc", SearchOption.AllDirectories))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub APortThatDoesNotExistGivesItsMessage()
         Ui.Run(Sub()
                    Fresh()
