@@ -477,9 +477,10 @@ Partial Public Class frmMain
         CType(sender, ToolStripDropDownItem).ShowDropDown()
     End Sub
 
-    'Enter is taken on its release: in a drop-down's box, Mono raises no KeyDown for it
+    'Both key events take Enter: Windows raises KeyDown for it, Mono raises only KeyUp in a drop-down's box;
+    'where both arrive, the second run changes nothing, the value being stored by then
     'A new IOR rescales the primary trace's distances, which go with 1.5 / IOR as LoadTrace computes them
-    Private Sub IORbox_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles IORbox.KeyUp
+    Private Sub IORbox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles IORbox.KeyDown, IORbox.KeyUp
         If e.KeyCode <> Keys.Enter Or TraceCount() = 0 Then Exit Sub
         If Not IsNumeric(IORbox.Text) OrElse CSng(IORbox.Text) <= 0 Then
             IORbox.Text = TraceInfo(PrimaryTraceIndex, 1)
@@ -497,8 +498,8 @@ Partial Public Class frmMain
         zg1.Invalidate()
     End Sub
 
-    'The primary curve moves by the new offset less the old one
-    Private Sub txtTraceOffset_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTraceOffset.KeyUp
+    'The primary curve moves by the new offset less the old one; Enter comes as KeyDown or KeyUp, as above
+    Private Sub txtTraceOffset_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTraceOffset.KeyDown, txtTraceOffset.KeyUp
         If e.KeyCode <> Keys.Enter Or TraceCount() = 0 Then Exit Sub
         If Not IsNumeric(txtTraceOffset.Text) Then
             txtTraceOffset.Text = CSng(TraceInfo(PrimaryTraceIndex, 7))

@@ -12,9 +12,10 @@ Public Class ViewTests
         Return Main.zg1.GraphPane.CurveList(Main.TraceInfo(Main.PrimaryTraceIndex, 0)).Points
     End Function
 
-    ''' <summary>Enter in a drop-down's box, as Mono raises it there: the key's release alone.</summary>
-    Private Shared Sub PressEnter(ByVal Box As ToolStripTextBox)
-        GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Box.TextBox, {New KeyEventArgs(Keys.Enter)})
+    ''' <summary>Enter in a drop-down's box, raised through the box as one key event alone: OnKeyDown
+    ''' (the key's press, as Windows raises it) or OnKeyUp (its release, all that Mono raises there).</summary>
+    Private Shared Sub PressEnter(ByVal Box As ToolStripTextBox, Optional ByVal KeyEvent As String = "OnKeyUp")
+        GetType(Control).GetMethod(KeyEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Box.TextBox, {New KeyEventArgs(Keys.Enter)})
     End Sub
 
     Private Shared Sub LoadOne()
@@ -42,10 +43,13 @@ Public Class ViewTests
                    Assert.Equal(Last, Points()(Points().Count - 1).X)
                    Assert.Equal("1.5", Main.IORbox.Text)
                    Main.IORbox.Text = "1.4"
-                   PressEnter(Main.IORbox)
+                   PressEnter(Main.IORbox, "OnKeyDown")
                    Assert.Equal(Last * 1.5 / 1.4, Points()(Points().Count - 1).X, 4)
                    Assert.Equal("1.4000", Main.TraceInfo(0, 1))
-                   Assert.Contains(Readouts(), Function(t) t.Contains("IOR = 1.4000"))
+                   Main.IORbox.Text = "1.6"
+                   PressEnter(Main.IORbox)
+                   Assert.Equal(Last * 1.5 / 1.6, Points()(Points().Count - 1).X, 4)
+                   Assert.Contains(Readouts(), Function(t) t.Contains("IOR = 1.6000"))
                End Sub)
     End Sub
 
@@ -58,11 +62,14 @@ Public Class ViewTests
                    PressEnter(Main.txtTraceOffset)
                    Assert.Equal(Before(100), Points()(100).Y)
                    Main.txtTraceOffset.Text = "2"
+                   PressEnter(Main.txtTraceOffset, "OnKeyDown")
+                   Assert.Equal(Before(100) + 2, Points()(100).Y, 4)
+                   Main.txtTraceOffset.Text = "-1"
                    PressEnter(Main.txtTraceOffset)
                    For i As Integer = 0 To Before.Length - 1 Step 97
-                       Assert.Equal(Before(i) + 2, Points()(i).Y, 4)
+                       Assert.Equal(Before(i) - 1, Points()(i).Y, 4)
                    Next
-                   Assert.Contains(Readouts(), Function(t) t.Contains("Offset = 2.00 dB"))
+                   Assert.Contains(Readouts(), Function(t) t.Contains("Offset = -1.00 dB"))
                End Sub)
     End Sub
 
