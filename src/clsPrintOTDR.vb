@@ -67,6 +67,7 @@ Public Class clsPrintOTDR
             frmMain.zg1.Height = nHeight
 
             e.Graphics.DrawImage(clipboarddata, e.MarginBounds.Left, nTop, ImageWidth, ImageHeight)
+            clipboarddata.Dispose()
             e.Graphics.DrawRectangle(Pens.Black, e.MarginBounds.Left, nTop, ImageWidth, ImageHeight)
             nTop += (ImageHeight + BoxHeight)
 
@@ -176,7 +177,7 @@ Public Class clsPrintOTDR
             ' doubles the box height.
             e.Graphics.DrawString("Notes:  " & Left(frmMain.Header(13), 58), New Font(PrintFont, FontStyle.Bold), Brushes.Black, ColPos, RowPos)
             If Len(frmMain.Header(13)) > 58 Then
-                e.Graphics.DrawString(Mid(frmMain.Header(13), 59, 64), New Font(PrintFont, FontStyle.Bold), Brushes.Black, ColPos, RowPos + 14)
+                e.Graphics.DrawString(Mid(frmMain.Header(13), 59, 64), New Font(PrintFont, FontStyle.Bold), Brushes.Black, ColPos, RowPos + BoxHeight)
                 NoteBoxHeight = NoteBoxHeight * 2
             End If
 

@@ -64,10 +64,11 @@ Public Class clsTelcordiaFile
         MyCkSumWriter.Write(Cksum)
 
         Try
-            Dim ThisStream As System.IO.FileStream = New System.IO.FileStream(ThisFile, IO.FileMode.Create)
+            Using ThisStream As System.IO.FileStream = New System.IO.FileStream(ThisFile, IO.FileMode.Create)
             MemStream.WriteTo(ThisStream)
             ThisStream.Close()
             ThisStream.Dispose()
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
@@ -123,7 +124,7 @@ Public Class clsTelcordiaFile
 
         WriteString(MapWriter, "Cksum")
         MapWriter.Write(CUShort(200))
-        MapWriter.Write(CInt(10))
+        MapWriter.Write(CInt(8))
 
         MapWriter.Flush()
 
@@ -394,8 +395,7 @@ Public Class clsTelcordiaFile
         Dim DataPoints As Integer = Me.NumPoints
         Dim AttenAtPoint As Double
         Dim NewNumDataPoints As Integer
-        ' A Short counter overflows for traces of more than 32768 points.
-        Dim Counter As Short
+        Dim Counter As Integer
 
         WriteString(MyWriter, "DataPts")
         MyWriter.Write(CInt(DataPoints))
@@ -623,6 +623,7 @@ Public Class clsTelcordiaFile
             MyBinReader.Close()
 
         Catch ex As Exception
+            If ThisFile IsNot Nothing Then ThisFile.Close()
             MessageBox.Show("There Is a Problem Opening This File.  Either It Is Not The Proper Format, or It Is Corrupt")
             frmMain.ClearTraceInfo(TraceNumber)
         End Try

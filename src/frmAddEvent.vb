@@ -2,7 +2,7 @@ Public Class frmAddEvent
 
     Private Sub frmAddEvent_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         lblUnit.Text = frmMain.Unit
-        Dim index As Int16
+        Dim index As Integer
         Dim temp As Single
         ' Location choices are the primary trace's X values, rounded to three decimals.
         For index = 0 To frmMain.zg1.GraphPane.CurveList(frmMain.TraceInfo(frmMain.PrimaryTraceIndex, 0)).Points.Count - 1
@@ -29,12 +29,17 @@ Public Class frmAddEvent
                 End If
             End If
         Next
-        ' Takes the first point at or past the entered distance and uses the point before it. With
-        ' points 0.000, 0.125 and 0.250 and 0.200 entered, Eventindex is 1.
+        ' Takes the first point at or past the entered distance and uses the point before it, or the
+        ' first point when there is none before it. With points 0.000, 0.125 and 0.250 and 0.200
+        ' entered, Eventindex is 1. Text that is no number is refused like a distance past the end.
+        If Not IsNumeric(cmbLocation.Text) Then
+            MessageBox.Show("Please Select Location")
+            Exit Sub
+        End If
         For j = 0 To cmbLocation.Items.Count - 1
             tmp = FormatNumber(cmbLocation.Items(j).ToString, 3)
             If cmbLocation.Text <= tmp Then
-                Eventindex = j - 1
+                If j > 0 Then Eventindex = j - 1
                 Exit For
             Else
                 If j = cmbLocation.Items.Count - 1 Then

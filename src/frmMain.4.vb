@@ -168,8 +168,8 @@ Partial Public Class frmMain
         ' The trace folder sits beside the list file, is named after it and ends with a backslash.
         ' For example, "...\Default.trl" gives "...\Default\".
         TraceListDirectory = System.IO.Path.GetDirectoryName(TraceListFileName) & "\" & System.IO.Path.GetFileNameWithoutExtension(TraceListFileName) & "\"
-        If Directory.Exists(DefaultTraceList) Then
-            Dim files() As String = Directory.GetFiles(DefaultTraceList)
+        If Directory.Exists(TraceListDirectory) Then
+            Dim files() As String = Directory.GetFiles(TraceListDirectory)
             Try
                 Dim cnt As Int16
                 For cnt = 0 To UBound(files)
@@ -249,8 +249,10 @@ Partial Public Class frmMain
         Dim EditedItem As ListViewItem = TraceList.Items(e.Item)
         Try
 
-            Dim OldFile As String = TraceListDirectory & TraceList.SelectedItems(0).Text
+            Dim OldFile As String = TraceListDirectory & EditedItem.Text
             Dim NewFile As String = TraceListDirectory & newName
+            ' The item's own name is no rename, and its file must not be replaced by itself.
+            If NewFile = OldFile Then Exit Sub
             If File.Exists(NewFile) Then
                 Select Case MessageBox.Show("Replace Existing File?", "File Exists", MessageBoxButtons.OKCancel)
                     Case Windows.Forms.DialogResult.Cancel

@@ -297,7 +297,8 @@ Partial Public Class frmMain
 
         Catch ex As Exception
             ' Any read or conversion failure, such as a non-numeric line, clears the whole slot so
-            ' it does not count as loaded.
+            ' it does not count as loaded. The file is closed first.
+            If reader1 IsNot Nothing Then reader1.Close()
             MessageBox.Show(ex.Message)
             ClearTraceInfo(TraceNumber)
             Exit Sub

@@ -515,10 +515,11 @@ Partial Public Class frmMain
                 EventList.Items(y).Text = EventList.Items(y).Text - 1
             Next
             ' If the end event was deleted, the new last event becomes the end and its row is
-            ' rebuilt. Events after the deleted one shift down by one.
+            ' rebuilt, or the row goes when no event is left. Events after the deleted one shift
+            ' down by one.
             If EndEvent = ItemIndex + 1 Then
                 EndEvent = EventList.Items.Count
-                MarkEnd()
+                If EndEvent Then MarkEnd() Else EndList.Items.Clear()
             ElseIf EndEvent > ItemIndex Then
                 EndEvent -= 1
             End If
@@ -547,16 +548,18 @@ Partial Public Class frmMain
             DeleteEvents()
         End If
         Dim EventNumber As Short
-        ' The new event takes the number of the first stored event at or after LocationIndex. Past
-        ' all events, it gets Count + 1.
+        ' The new event takes the number of the first stored event at or after LocationIndex, slot 0
+        ' being the placeholder. Past all events, it gets Count + 1.
         For x As Short = 0 To EventList.Items.Count
-            If LocationIndex <= EventIndex(x) Then
+            If x > 0 AndAlso LocationIndex <= EventIndex(x) Then
                 EventNumber = x
                 Exit For
             ElseIf x = EventList.Items.Count Then
                 EventNumber = x + 1
             End If
         Next
+        ' An event put in before the end event moves the end event's number up by one.
+        If EventNumber <= EndEvent Then EndEvent += 1
         AddMarkerPoint(EventType, LocationIndex, EventNumber)
     End Sub
 

@@ -23,7 +23,7 @@ Partial Public Class frmMain
             ' Short line counter: a source with more than 32767 lines overflows, and the Catch
             ' below reports it.
             Dim LastIndex As Short = 0
-            Dim filereader As StreamReader = New StreamReader(TraceInfo(PrimaryTraceIndex, 0))
+            Using filereader As StreamReader = New StreamReader(TraceInfo(PrimaryTraceIndex, 0))
             Dim FileStream As String = TraceInfo(PrimaryTraceIndex, 2)
             Dim Ignore As Short
             If FileStream = ("1") Then
@@ -36,7 +36,7 @@ Partial Public Class frmMain
             Dim curLine As String
             Do
                 curLine = filereader.ReadLine
-                If curLine = Nothing Then
+                If curLine Is Nothing Then
                     Exit Do
                 End If
 
@@ -57,6 +57,7 @@ Partial Public Class frmMain
             filewriter.Write(filetext.ToString())
             filewriter.Close()
             filewriter.Dispose()
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message())
         End Try
@@ -281,7 +282,7 @@ Partial Public Class frmMain
                 Try
                     HeadReader = New StreamReader(TraceFileName)
                     ' The header block starts two lines after the first line that contains a
-                    ' period.
+                    ' period. A file with no such line ends the search at its end.
                     Do
                         Current = HeadReader.ReadLine()
                         If InStr(Current, ".") Then
@@ -289,7 +290,7 @@ Partial Public Class frmMain
                             HeadReader.ReadLine()
                             Exit Do
                         End If
-                    Loop
+                    Loop Until Current Is Nothing
 
                     For i = 0 To 13
                         ' If the file ends inside the header, Header itself is cleared. The

@@ -97,6 +97,15 @@ Public Class FileTests
                        Assert.Equal(Trc(i).X, Sor(i).X, 6)
                        Assert.Equal(Trc(i).Y, Sor(i).Y, 2)
                    Next
+                   ' A trace of more than 32768 points is saved whole, two bytes a point.
+                   Dim Primary As ZedGraph.PointPairList = Main.zg1.GraphPane.CurveList(Main.TraceInfo(Main.PrimaryTraceIndex, 0)).Points
+                   Dim Added As Integer = 40000 - Primary.Count
+                   Main.SaveTraceAs(Path.Combine(Dir, "short.sor"))
+                   For i As Integer = 1 To Added
+                       Primary.Add(Primary(Primary.Count - 1).X + 0.001, 1)
+                   Next
+                   Main.SaveTraceAs(Path.Combine(Dir, "long.sor"))
+                   Assert.Equal(2 * Added, New FileInfo(Path.Combine(Dir, "long.sor")).Length - New FileInfo(Path.Combine(Dir, "short.sor")).Length)
                End Sub)
     End Sub
 
@@ -148,11 +157,29 @@ Public Class FileTests
                    Main.TraceList.Items(0).Selected = True
                    Main.RenameTraceContextMenuItem.PerformClick()
                    ' What the list raises when the user ends the edit with Enter.
-                   GetType(EvvaZo.frmMain).GetMethod("TraceList_AfterLabelEdit", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main, {Main.TraceList, New LabelEditEventArgs(0, "renamed")})
+                   Dim EndEdit As Action(Of Integer, String) = Sub(Index, Label) GetType(EvvaZo.frmMain).GetMethod("TraceList_AfterLabelEdit", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main, {Main.TraceList, New LabelEditEventArgs(Index, Label)})
+                   EndEdit(0, "renamed")
                    Assert.Equal({"renamed.trc", "b.trc"}, Items())
                    Assert.True(File.Exists(Main.TraceListDirectory & "renamed.trc"))
                    Assert.Equal(Main.TraceListDirectory & "renamed.trc", Main.TraceInfo(0, 0))
                    Assert.Equal({"renamed.trc", "b.trc"}, File.ReadAllLines(Path.Combine(Dir, "Test.trl")))
+                   ' The edited item is renamed, not the first selected one.
+                   Main.TraceList.Items(1).Selected = True
+                   EndEdit(1, "b2")
+                   Assert.Equal({"renamed.trc", "b2.trc"}, Items())
+                   Assert.True(File.Exists(Main.TraceListDirectory & "renamed.trc"))
+                   Assert.True(File.Exists(Main.TraceListDirectory & "b2.trc"))
+                   ' Its own name is no rename: nothing is asked, and the file stays.
+                   Dim Asked As Integer = 0
+                   Dim Replies As System.Windows.Forms.Timer = Answer(Sub(F)
+                                                                          Asked += 1
+                                                                          F.DialogResult = DialogResult.OK
+                                                                      End Sub, True)
+                   EndEdit(0, "renamed")
+                   Replies.Dispose()
+                   Assert.Equal(0, Asked)
+                   Assert.Equal({"renamed.trc", "b2.trc"}, Items())
+                   Assert.True(File.Exists(Main.TraceListDirectory & "renamed.trc"))
                End Sub)
     End Sub
 

@@ -62,20 +62,22 @@ Public Module Ui
         Return Folder
     End Function
 
-    ''' <summary>Once the next modal form opens, Reply is run on it.</summary>
-    Public Sub Answer(ByVal Reply As Action(Of Form))
+    ''' <summary>Once the next modal form opens, Reply is run on it (on the newest, when a modal form
+    ''' opens another); Always runs it on every one until the returned timer is disposed.</summary>
+    Public Function Answer(ByVal Reply As Action(Of Form), Optional ByVal Always As Boolean = False) As System.Windows.Forms.Timer
         Dim Tick As New System.Windows.Forms.Timer With {.Interval = 100}
         AddHandler Tick.Tick, Sub()
-                                  For Each F As Form In Application.OpenForms
+                                  For Each F As Form In Application.OpenForms.Cast(Of Form).Reverse()
                                       If F.Modal Then
-                                          Tick.Dispose()
+                                          If Not Always Then Tick.Dispose()
                                           Reply(F)
                                           Exit For
                                       End If
                                   Next
                               End Sub
         Tick.Start()
-    End Sub
+        Return Tick
+    End Function
 
     Public Sub Answer(ByVal Result As DialogResult)
         Answer(Sub(F) F.DialogResult = Result)

@@ -160,6 +160,13 @@ Public Class ViewTests
                    Answer(DialogResult.OK)
                    Main.ShowHeaderContextMenuItem.PerformClick()
                    Assert.Equal("", Main.Header(5))
+                   ' A file with no line holding a period has no header to find.
+                   Answer(DialogResult.OK)
+                   Main.tsbHeader.PerformClick()
+                   File.WriteAllLines(Main.TraceListDirectory & "b.trc", {"0", "1"})
+                   Answer(DialogResult.OK)
+                   Main.ShowHeaderContextMenuItem.PerformClick()
+                   Assert.Equal("", Main.Header(5))
                End Sub)
     End Sub
 
@@ -193,6 +200,33 @@ Public Class ViewTests
                    Main.EventList.Items(1).Selected = True
                    Main.MarkAsEndContextMenuItem.PerformClick()
                    Assert.Equal(Main.EventList.Items(1).SubItems(1).Text, Main.EndList.Items(0).SubItems(1).Text)
+                   ' The first location has no point before it; an event put in before the end
+                   ' leaves the end where it was.
+                   AddEventAt("0.000")
+                   Main.AddEventContextMenuItem.PerformClick()
+                   Assert.Equal(Count + 1, Main.EventList.Items.Count)
+                   Assert.Equal("0.000 Km", Main.EventList.Items(0).SubItems(1).Text)
+                   GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main.EndList, {EventArgs.Empty})
+                   Assert.Equal(Main.EventList.Items(2).SubItems(1).Text, FormatNumber(Points()(Field("Activeindex")).X, 3) & Main.Unit)
+                   ' A location that is no number is refused with a message, and the dialog stays.
+                   Dim Refused As Boolean = False
+                   Answer(Sub(F)
+                              Dim Dialog As EvvaZo.frmAddEvent = F
+                              Dialog.cmbEventType.SelectedIndex = 1
+                              Dialog.cmbLocation.Text = "abc"
+                              Answer(Sub(M)
+                                         Refused = M IsNot Dialog AndAlso Dialog.Visible
+                                         M.DialogResult = DialogResult.OK
+                                     End Sub)
+                              Try
+                                  Dialog.OK_Button.PerformClick()
+                              Finally
+                                  Dialog.Cancel_Button.PerformClick()
+                              End Try
+                          End Sub)
+                   Main.AddEventContextMenuItem.PerformClick()
+                   Assert.True(Refused)
+                   Assert.Equal(Count + 1, Main.EventList.Items.Count)
                End Sub)
     End Sub
 
