@@ -327,18 +327,19 @@ Partial Public Class frmMain
 
         If EventNumber = 1 Then
             ' The loss is measured from 16 points past the previous event, or from point 32 for
-            ' the first event.
+            ' the first event; past the curve's end it is N/A.
             sng = 16
         Else : sng = EventIndex(EventNumber - 1)
         End If
 
-        Dim InitialLoss As String = FormatNumber(MyCurve.Points(sng + 16).Y - EventPoint.Y, 2) & " dB"
+        Dim InitialLoss As String = If(sng + 16 < MyCurve.NPts, FormatNumber(MyCurve.Points(sng + 16).Y - EventPoint.Y, 2) & " dB", "N/A")
         LossAtReflectance = dBperKmLoss(sng + 16, IndexOfEvent)
 
         Dim EventDescription As String = ""
         Select Case EventType
             Case 0
-                If MyCurve.Points(IndexOfEvent + 4).Y > SatLevel Then
+                ' An event fewer than four points from the curve's end runs off it, as a fiber end.
+                If IndexOfEvent + 4 >= MyCurve.NPts OrElse MyCurve.Points(IndexOfEvent + 4).Y > SatLevel Then
                     EventDescription = "Sat"
                     Dim SatCounter As Short = 0
                     ' Scans FiberType + 4 points and calls this the fiber end once FiberType of

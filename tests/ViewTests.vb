@@ -170,10 +170,10 @@ Public Class ViewTests
                End Sub)
     End Sub
 
-    Private Shared Sub AddEventAt(ByVal Location As String)
+    Private Shared Sub AddEventAt(ByVal Location As String, Optional ByVal EventType As Integer = 1)
         Answer(Sub(F)
                    Dim Dialog As EvvaZo.frmAddEvent = F
-                   Dialog.cmbEventType.SelectedIndex = 1
+                   Dialog.cmbEventType.SelectedIndex = EventType
                    Dialog.cmbLocation.Text = Location
                    Dialog.OK_Button.PerformClick()
                End Sub)
@@ -227,6 +227,14 @@ Public Class ViewTests
                    Main.AddEventContextMenuItem.PerformClick()
                    Assert.True(Refused)
                    Assert.Equal(Count + 1, Main.EventList.Items.Count)
+                   ' A reflective event at the last location, fewer than four points from the end and
+                   ' fewer than sixteen past the event before it.
+                   AddEventAt(FormatNumber(Points()(Points().Count - 10).X, 3))
+                   Main.AddEventContextMenuItem.PerformClick()
+                   AddEventAt(FormatNumber(Points()(Points().Count - 1).X, 3), 0)
+                   Main.AddEventContextMenuItem.PerformClick()
+                   Assert.Equal(Count + 3, Main.EventList.Items.Count)
+                   Assert.Equal("N/A", Main.EventList.Items(Count + 2).SubItems(3).Text)
                End Sub)
     End Sub
 
