@@ -3,7 +3,7 @@ Public NotInheritable Class SplashScreen
 #Region " Private Members "
 #End Region
    
-    Private Sub SplashScreen1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SplashScreen_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Select Case My.Settings.Company
             Case "WELSAVO"
                 ' Size includes the window border, unlike ClientSize.

@@ -594,7 +594,7 @@ Partial Public Class frmMain
     'Mouse leave events of controls used to shift-click the trace name.
     'previously needed to disable another event.
     '###
-    Private Sub eventlist_Mouseleave(ByVal sender As Object, ByVal e As System.EventArgs) Handles EventList.MouseLeave
+    Private Sub EventList_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles EventList.MouseLeave
         ' Skipped while a trace name is being edited, so the edit keeps focus.
         If ChangingTraceName = False Then
             For Each ctrl As Control In Me.Controls
@@ -602,14 +602,14 @@ Partial Public Class frmMain
             Next
         End If
     End Sub
-    Private Sub TraceList_Mouseleave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TraceList.MouseLeave
+    Private Sub TraceList_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TraceList.MouseLeave
         If ChangingTraceName = False Then
             For Each ctrl As Control In Me.Controls
                 If ctrl.Focused Then zg1.Focus()
             Next
         End If
     End Sub
-    Private Sub endlistList_Mouseleave(ByVal sender As Object, ByVal e As System.EventArgs) Handles EndList.MouseLeave
+    Private Sub EndList_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles EndList.MouseLeave
         If ChangingTraceName = False Then
             For Each ctrl As Control In Me.Controls
                 If ctrl.Focused Then zg1.Focus()
@@ -624,7 +624,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Function ZedGraphControl1_MouseDownEvent(ByVal zgControl As ZedGraphControl, ByVal e As System.Windows.Forms.MouseEventArgs) As Boolean Handles zg1.MouseDownEvent
+    Private Function zg1_MouseDownEvent(ByVal zgControl As ZedGraphControl, ByVal e As System.Windows.Forms.MouseEventArgs) As Boolean Handles zg1.MouseDownEvent
         If TraceCount() = 0 Then
             Exit Function
         End If

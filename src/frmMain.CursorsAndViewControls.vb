@@ -29,7 +29,7 @@ Partial Public Class frmMain
     End Sub
 
     'Stops moving the cursors
-    Private Function ZedGraphControl1_MouseUpEvent(ByVal zgControl As ZedGraph.ZedGraphControl, ByVal e As System.Windows.Forms.MouseEventArgs) As Boolean Handles zg1.MouseUpEvent
+    Private Function zg1_MouseUpEvent(ByVal zgControl As ZedGraph.ZedGraphControl, ByVal e As System.Windows.Forms.MouseEventArgs) As Boolean Handles zg1.MouseUpEvent
         ScrollTimer.Enabled = False
         ' Returning False lets ZedGraph carry on with its default handling.
         Return False 'no menu changes

@@ -7,7 +7,7 @@ Partial Public Class frmMain
         Me.SendToBack()
     End Sub
 
-    Private Sub frmOTDRmain_Load(ByVal Sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal Sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' set ZedGraph properties for OTDR use
         With zg1.GraphPane
             'X - AXIS
