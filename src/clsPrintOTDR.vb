@@ -61,13 +61,13 @@ Public Class clsPrintOTDR
             frmMain.zg1.Height = 470
             ' Order matters: resize and show the legend, take the image, then restore the
             ' on-screen graph. The image is taken directly, as Mono's clipboard gives no image back.
-            Dim clipboarddata As System.Drawing.Image = frmMain.zg1.GetImage()
+            Dim GraphImage As System.Drawing.Image = frmMain.zg1.GetImage()
             frmMain.zg1.GraphPane.Legend.IsVisible = False
             frmMain.zg1.Width = nWidth
             frmMain.zg1.Height = nHeight
 
-            e.Graphics.DrawImage(clipboarddata, e.MarginBounds.Left, nTop, ImageWidth, ImageHeight)
-            clipboarddata.Dispose()
+            e.Graphics.DrawImage(GraphImage, e.MarginBounds.Left, nTop, ImageWidth, ImageHeight)
+            GraphImage.Dispose()
             e.Graphics.DrawRectangle(Pens.Black, e.MarginBounds.Left, nTop, ImageWidth, ImageHeight)
             nTop += (ImageHeight + BoxHeight)
 

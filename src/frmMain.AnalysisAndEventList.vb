@@ -26,7 +26,7 @@ Partial Public Class frmMain
         Dim ResetCounter As Short = 0
 
         Dim EventType As Short '0=Sat, 1=Splice, 2=Connector loss
-        Dim IsSplice As Boolean
+        Dim EventCancelled As Boolean
         Dim NoiseMultiplier As Single
         Dim SlopeDifferentialThreshold As Single
         Dim ZeroPoint As Short
@@ -161,11 +161,11 @@ Partial Public Class frmMain
                     End If
                 Next
                 If x = 0 Then Continue For
-                IsSplice = False
-                ' IsSplice receives CancelEvent. True means AddMarkerPoint rejected the splice or
-                ' gain candidate, so the event number is reused and no points are skipped.
-                AddMarkerPoint(EventType, x, LoopCounter, True, IsSplice)
-                If IsSplice = False Then
+                EventCancelled = False
+                ' EventCancelled receives CancelEvent. True means AddMarkerPoint rejected the splice
+                ' or gain candidate, so the event number is reused and no points are skipped.
+                AddMarkerPoint(EventType, x, LoopCounter, True, EventCancelled)
+                If EventCancelled = False Then
                     LoopCounter += 1
                     SkipCounter = 4
                     ResetCounter = 12
@@ -296,7 +296,7 @@ Partial Public Class frmMain
         Dim LossAtReflectance As String
         Dim FiberType As Short
         Dim ThisItem As ListViewItem
-        Dim sng As Short
+        Dim PreviousEventIndex As Short
         Dim SatLevel As Single = 23.33 + CDbl(TraceInfo(PrimaryTraceIndex, 7))
         Dim MyCurve As CurveItem = zg1.GraphPane.CurveList(TraceInfo(PrimaryTraceIndex, 0))
         Dim EventPoint As New PointPair(MyCurve.Points(IndexOfEvent))
@@ -328,12 +328,12 @@ Partial Public Class frmMain
         If EventNumber = 1 Then
             ' The loss is measured from 16 points past the previous event, or from point 32 for
             ' the first event; past the curve's end it is N/A.
-            sng = 16
-        Else : sng = EventIndex(EventNumber - 1)
+            PreviousEventIndex = 16
+        Else : PreviousEventIndex = EventIndex(EventNumber - 1)
         End If
 
-        Dim InitialLoss As String = If(sng + 16 < MyCurve.NPts, FormatNumber(MyCurve.Points(sng + 16).Y - EventPoint.Y, 2) & " dB", "N/A")
-        LossAtReflectance = dBperKmLoss(sng + 16, IndexOfEvent)
+        Dim InitialLoss As String = If(PreviousEventIndex + 16 < MyCurve.NPts, FormatNumber(MyCurve.Points(PreviousEventIndex + 16).Y - EventPoint.Y, 2) & " dB", "N/A")
+        LossAtReflectance = dBperKmLoss(PreviousEventIndex + 16, IndexOfEvent)
 
         Dim EventDescription As String = ""
         Select Case EventType

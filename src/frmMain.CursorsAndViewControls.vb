@@ -124,7 +124,7 @@ Partial Public Class frmMain
 
     'updates the location of the cursors
     Private Sub ScaleCursors()
-        Dim RangePWTxtVal As String
+        Dim DistanceText As String
         Dim AX, BX As Single
         ' Keeps Aindex no greater than Bindex by dragging the inactive cursor along with the
         ' active one.
@@ -137,7 +137,7 @@ Partial Public Class frmMain
                 If Aindex >= Bindex Then Bindex = Aindex
         End Select
         Dim ApointXY, BpointXY As PointPair
-        Dim MainText2 As String
+        Dim LossText As String
         Dim Offset As Single
 
         If TraceCount() <> 0 Then
@@ -148,18 +148,18 @@ Partial Public Class frmMain
             BX = BpointXY.X
 
 
-            RangePWTxtVal = "A-B Distance = " & _
+            DistanceText = "A-B Distance = " & _
                 FormatNumber(BpointXY.X - ApointXY.X, 3) & Unit
 
             'A-B loss or dB/km Loss is present in the TextObj LossDistanceTxt
             Select Case LossMode
                 Case 1
-                    MainText2 = "A-B Loss = " & _
+                    LossText = "A-B Loss = " & _
                         FormatNumber(ApointXY.Y - BpointXY.Y, 2) & " dB"
                 Case 2
-                    MainText2 = "dB / " & Microsoft.VisualBasic.Right(Unit, 2) & " = " & dBperKmLoss(Aindex, Bindex)
+                    LossText = "dB / " & Microsoft.VisualBasic.Right(Unit, 2) & " = " & dBperKmLoss(Aindex, Bindex)
                 Case Else   'Splice
-                    MainText2 = " Splice = " & SpliceLoss(Activeindex)
+                    LossText = " Splice = " & SpliceLoss(Activeindex)
             End Select
 
             'Cursor positions and A-B distance are present in the TextObj PosTxt
@@ -167,9 +167,9 @@ Partial Public Class frmMain
                 FormatNumber(ApointXY.X, 3) & Unit & "" & _
                 vbLf & "B = " & _
                 FormatNumber(BpointXY.X, 3) & Unit & vbLf & _
-                RangePWTxtVal
+                DistanceText
 
-            LossDistanceTxt.Text = MainText2 & _
+            LossDistanceTxt.Text = LossText & _
                 vbLf & "Offset = " & _
                 FormatNumber(TraceInfo(PrimaryTraceIndex, 7), 2) & " dB" & _
                 vbLf & "Event Sens = " & EventSensitivity
@@ -178,21 +178,21 @@ Partial Public Class frmMain
             ' DistanceFactor 1 shows 0.5.
             AX = Aindex / 1000 * DistanceFactor
             BX = Bindex / 1000 * DistanceFactor
-            RangePWTxtVal = "A-B Distance = " & _
+            DistanceText = "A-B Distance = " & _
                 FormatNumber(BX - AX, 3) & Unit
             Select Case LossMode
                 Case 1
-                    MainText2 = "A-B Loss = N/A"
+                    LossText = "A-B Loss = N/A"
                 Case 2
-                    MainText2 = "dB / " & Microsoft.VisualBasic.Right(Unit, 2) & " = N/A"
+                    LossText = "dB / " & Microsoft.VisualBasic.Right(Unit, 2) & " = N/A"
                 Case Else   'Splice
-                    MainText2 = " Splice = N/A"
+                    LossText = " Splice = N/A"
             End Select
             PosTxt.Text = "A = " & _
                 FormatNumber(AX, 3) & Unit & vbLf & "B = " & _
                 FormatNumber(BX, 3) & Unit & vbLf & _
-                RangePWTxtVal
-            LossDistanceTxt.Text = MainText2 & vbLf & "Offset = N/A" & _
+                DistanceText
+            LossDistanceTxt.Text = LossText & vbLf & "Offset = N/A" & _
                 vbLf & "Event Sens = N/A"
             IORWaveTxt.Text = "λ = N/A" & vbLf & "IOR = N/A" & vbLf & _
                              "Zoom = " & zoom & "X"
@@ -401,7 +401,7 @@ Partial Public Class frmMain
     End Function
 
     Private Function SpliceLoss(ByVal CursorIndex As Short, Optional ByVal AnalyzingTrace As Boolean = False) As String
-        Dim SplicePosition As Short
+        Dim LossHundredths As Short
         Dim i, i2, i3, IndexRemains, i4 As Short
         Dim ASpliceSum, BSpliceSum, CSpliceSum As Single
         With zg1.GraphPane.CurveList.Item(TraceInfo(PrimaryTraceIndex, 0))
@@ -448,9 +448,9 @@ Partial Public Class frmMain
             Dim LossVal As Single = ASpliceSum - BSpliceSum - CSpliceSum
             ' Truncates toward zero to 0.01 dB rather than rounding, so 0.178 shows as 0.17 and
             ' -0.178 as -0.17.
-            SplicePosition = Truncate(LossVal * 100)
+            LossHundredths = Truncate(LossVal * 100)
             ' Forces a leading zero and shows negatives with a minus sign rather than parentheses.
-            SpliceLoss = FormatNumber(SplicePosition / 100, 2, TriState.True, TriState.False) & " dB"
+            SpliceLoss = FormatNumber(LossHundredths / 100, 2, TriState.True, TriState.False) & " dB"
             ' The splice curves are only drawn in loss mode 3 outside analysis, and both must
             ' already hold at least SpliceZone points.
             If LossMode = 3 And AnalyzingTrace = False Then

@@ -24,12 +24,12 @@ Partial Public Class frmMain
             ' below reports it.
             Dim LastIndex As Short = 0
             Using filereader As StreamReader = New StreamReader(TraceInfo(PrimaryTraceIndex, 0))
-            Dim FileStream As String = TraceInfo(PrimaryTraceIndex, 2)
-            Dim Ignore As Short
-            If FileStream = ("1") Then
-                Ignore = 4098
+            Dim RangeCode As String = TraceInfo(PrimaryTraceIndex, 2)
+            Dim IORLine As Short
+            If RangeCode = ("1") Then
+                IORLine = 4098
             Else
-                Ignore = 8194
+                IORLine = 8194
             End If
 
             Dim filetext As StringBuilder = New StringBuilder
@@ -42,7 +42,7 @@ Partial Public Class frmMain
 
                 ' Only that one line is swapped for the text in column 1; every other line is
                 ' copied unchanged.
-                If LastIndex = Ignore Then
+                If LastIndex = IORLine Then
                     filetext.AppendLine(TraceInfo(PrimaryTraceIndex, 1))
                 Else
                     filetext.AppendLine(curLine)

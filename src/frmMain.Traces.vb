@@ -231,7 +231,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub LoadTrace(ByVal FileName As String, ByVal TraceNumber As Short)
-        Dim Para1int As Short, sig1 As Single
+        Dim Para1int As Short, TraceIOR As Single
         Dim OptimumIOR As Single
         Dim index As Integer
         Dim mypts As ZedGraph.PointPairList
@@ -267,7 +267,7 @@ Partial Public Class frmMain
                 'INSTR looks for a . character in the string
                 If InStr(myline, ".") Then
                     'if . character found then convert myline
-                    sig1 = CSng(myline)
+                    TraceIOR = CSng(myline)
                     Para3 = CShort(reader1.ReadLine())
                     PrescanMode = CShort(reader1.ReadLine())
                     Exit Do
@@ -311,7 +311,7 @@ goodfile:
         ' wavelength, 7 offset, 8 OptimumIOR.
         TraceInfo(TraceNumber, 7) = 0
 
-        TraceInfo(TraceNumber, 1) = sig1     'save ior
+        TraceInfo(TraceNumber, 1) = TraceIOR     'save ior
 
         txtTraceOffset.Text = 0
 
@@ -554,7 +554,7 @@ goodfile:
         ' DistanceFactor 1 and IOR 1.5 gives 0.001 per sample, so index 500 plots at 0.5. The last
         ' 17 dB entries are never plotted.
         For index = 0 To UBound(dBKmArray) - 17
-            mypts.Add(index * lambda * (1.5 / sig1), dBKmArray(index))
+            mypts.Add(index * lambda * (1.5 / TraceIOR), dBKmArray(index))
         Next index
 
         Select Case TraceNumber

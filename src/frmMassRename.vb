@@ -12,7 +12,7 @@ Public Class frmMassRename
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Dim OldString As String
+        Dim NewName As String
         Dim NewString As String
         Dim OldFile As String
         Dim NewFile As String
@@ -31,13 +31,13 @@ Public Class frmMassRename
                 ' Both sides are lowercased, so the match ignores case but the new name comes out
                 ' in lower case. Only the first match is replaced, e.g. "Route_A.trc" with find
                 ' "route" and replace "Loop" gives "Loop_a.trc".
-                OldString = Replace(frmMain.TraceList.SelectedItems(i).Text.ToLower(), tbFind.Text.ToLower(), NewString, 1)
+                NewName = Replace(frmMain.TraceList.SelectedItems(i).Text.ToLower(), tbFind.Text.ToLower(), NewString, 1)
                 OldFile = frmMain.TraceListDirectory & frmMain.TraceList.SelectedItems(i).Text
-                NewFile = frmMain.TraceListDirectory & OldString
+                NewFile = frmMain.TraceListDirectory & NewName
                 frmMain.FinishRename(OldFile, NewFile)
                 ' The item text changes only after FinishRename returns. If a rename throws, the
                 ' remaining items and SaveTraceList are skipped.
-                frmMain.TraceList.SelectedItems(i).Text = OldString
+                frmMain.TraceList.SelectedItems(i).Text = NewName
             Next
             frmMain.SaveTraceList(False)
         Catch ex As Exception
