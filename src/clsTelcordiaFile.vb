@@ -102,7 +102,7 @@ Public Class clsTelcordiaFile
         ' 86 is this map block's own length: 12 bytes for the "Map" entry, 16 each for GenParams,
         ' SupParams and FxdParams, 14 for DataPts and 12 for Cksum. Renaming or adding an entry
         ' changes it. 6 counts the blocks listed, including the map.
-        MapWriter.Write(CInt(86))
+        MapWriter.Write(86)
         MapWriter.Write(CShort(6))
 
         WriteString(MapWriter, "GenParams")
@@ -124,7 +124,7 @@ Public Class clsTelcordiaFile
 
         WriteString(MapWriter, "Cksum")
         MapWriter.Write(CUShort(200))
-        MapWriter.Write(CInt(8))
+        MapWriter.Write(8)
 
         MapWriter.Flush()
 
@@ -177,8 +177,8 @@ Public Class clsTelcordiaFile
         WriteString(MyWriter, Operator3)
         MyWriter.Write(CChar("B"))
         MyWriter.Write(CChar("C"))
-        MyWriter.Write(CInt(NumberOfFlashes))
-        MyWriter.Write(CInt(TypeOfAverage))
+        MyWriter.Write(NumberOfFlashes)
+        MyWriter.Write(TypeOfAverage)
         WriteString(MyWriter, TraceName)
         WriteString(MyWriter, CableIDNumber)
 
@@ -210,7 +210,7 @@ Public Class clsTelcordiaFile
 
     Private Sub FixedParamsBlock()
 
-        Dim MyPointList As ZedGraph.CurveItem = frmMain.zg1.GraphPane.CurveList(PrimaryCurveName)
+        Dim PrimaryCurve As ZedGraph.CurveItem = frmMain.zg1.GraphPane.CurveList(PrimaryCurveName)
 
         Dim MyWriter As New BinaryWriter(FixedParamsBlockStream)
 
@@ -269,8 +269,7 @@ Public Class clsTelcordiaFile
         LossThresh = temp * 0.23529411764705882
 
         'end of fiber
-        Dim temp2 As ZedGraph.PointPair = MyPointList.Points(MyPointList.Points.Count - 1)
-        EndOfFiber = temp2.X / frmMain.DistanceFactor * 500000.0
+        EndOfFiber = PrimaryCurve.Points(PrimaryCurve.Points.Count - 1).X / frmMain.DistanceFactor * 500000.0
 
         'noise floor level
         NoiseFloorLevel = 0
@@ -305,12 +304,6 @@ Public Class clsTelcordiaFile
                 BackscatterCoefficent = 1000
         End Select
 
-        Dim fp As ZedGraph.PointPair
-        fp = New ZedGraph.PointPair(MyPointList.Points(0))
-
-        Dim lp As ZedGraph.PointPair
-        lp = New ZedGraph.PointPair(MyPointList.Points(MyPointList.Points.Count - 1))
-
         Spare(0) = 0
         Spare(1) = 0
         Spare(2) = 0
@@ -320,29 +313,29 @@ Public Class clsTelcordiaFile
         MyWriter.Write(CChar("k"))
         MyWriter.Write(CChar("m"))
         MyWriter.Write(Wavelength)
-        MyWriter.Write(CInt(Acquisition_Offset))
-        MyWriter.Write(CInt(Acquisition_OffsetDistance))
-        MyWriter.Write(CShort(IORPrimary))
-        MyWriter.Write(CShort(BackscatterCoefficent))
-        MyWriter.Write(CInt(PulseWidth))
-        MyWriter.Write(CInt(NumberDataPoints))
-        MyWriter.Write(CInt(SamplingResolution))
-        MyWriter.Write(CShort(DistanceRange))
-        MyWriter.Write(CInt(temp))
-        MyWriter.Write(CUShort(LossThresh))
-        MyWriter.Write(CInt(EndOfFiber))
-        MyWriter.Write(CInt(NoiseFloorLevel))
-        MyWriter.Write(CInt(NoiseFloorScalingFactor))
+        MyWriter.Write(Acquisition_Offset)
+        MyWriter.Write(Acquisition_OffsetDistance)
+        MyWriter.Write(IORPrimary)
+        MyWriter.Write(BackscatterCoefficent)
+        MyWriter.Write(PulseWidth)
+        MyWriter.Write(NumberDataPoints)
+        MyWriter.Write(SamplingResolution)
+        MyWriter.Write(DistanceRange)
+        MyWriter.Write(temp)
+        MyWriter.Write(LossThresh)
+        MyWriter.Write(EndOfFiber)
+        MyWriter.Write(NoiseFloorLevel)
+        MyWriter.Write(NoiseFloorScalingFactor)
         MyWriter.Write(CUShort(PowerOffsetFirstPoint))
-        MyWriter.Write(CShort(IORSecondary))
+        MyWriter.Write(IORSecondary)
         MyWriter.Write(CUShort(LossCoeffOffset))
         MyWriter.Write(CUShort(200))
-        MyWriter.Write(CUShort(RefThresh))
-        MyWriter.Write(CUShort(SlopeThresh))
+        MyWriter.Write(RefThresh)
+        MyWriter.Write(SlopeThresh)
         MyWriter.Write(CChar("S"))
         MyWriter.Write(CChar("T"))
         For Counter = 0 To 3
-            MyWriter.Write(CInt(Spare(Counter)))
+            MyWriter.Write(Spare(Counter))
         Next Counter
 
         MyWriter.Flush()
@@ -394,13 +387,13 @@ Public Class clsTelcordiaFile
 
         Dim DataPoints As Integer = Me.NumPoints
         Dim AttenAtPoint As Double
-        Dim NewNumDataPoints As Integer
+        Dim StoredValue As Integer
         Dim Counter As Integer
 
         WriteString(MyWriter, "DataPts")
-        MyWriter.Write(CInt(DataPoints))
+        MyWriter.Write(DataPoints)
         MyWriter.Write(CShort(1))
-        MyWriter.Write(CInt(DataPoints))
+        MyWriter.Write(DataPoints)
         MyWriter.Write(CShort(1000))
 
         For Counter = 0 To DataPoints - 1
@@ -410,8 +403,8 @@ Public Class clsTelcordiaFile
             ' Capped at 24 so the stored value is not negative: 10.5 is stored as (24 - 10.5) *
             ' 1000 = 13500. Values below -41.535 do not fit the UShort and make CUShort throw.
             If AttenAtPoint > 24 Then AttenAtPoint = 24
-            NewNumDataPoints = (24 - AttenAtPoint) * 1000.0
-            MyWriter.Write(CUShort(NewNumDataPoints))
+            StoredValue = (24 - AttenAtPoint) * 1000.0
+            MyWriter.Write(CUShort(StoredValue))
 
         Next Counter
 
@@ -588,7 +581,6 @@ Public Class clsTelcordiaFile
                     MyPointList.Add(K * MaxX, ThisVal)
                 Next K
 
-                Dim dcurve As ZedGraph.LineItem
                 Dim ThisColor As System.Drawing.Color
                 Select Case TraceNumber
                     Case 0
@@ -602,7 +594,7 @@ Public Class clsTelcordiaFile
                     Case 4
                         ThisColor = Drawing.Color.Purple
                 End Select
-                dcurve = frmMain.zg1.GraphPane.AddCurve(TraceName, MyPointList, ThisColor, ZedGraph.SymbolType.Default)
+                frmMain.zg1.GraphPane.AddCurve(TraceName, MyPointList, ThisColor, ZedGraph.SymbolType.Default)
             Else
                 frmMain.Header(0) = Nothing
                 frmMain.Header(1) = Nothing

@@ -3,11 +3,11 @@ Public Class frmAddEvent
     Private Sub frmAddEvent_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         lblUnit.Text = frmMain.Unit
         Dim index As Integer
-        Dim temp As Single
+        Dim PointLocation As Single
         ' Location choices are the primary trace's X values, rounded to three decimals.
         For index = 0 To frmMain.zg1.GraphPane.CurveList(frmMain.TraceInfo(frmMain.PrimaryTraceIndex, 0)).Points.Count - 1
-            temp = FormatNumber(frmMain.zg1.GraphPane.CurveList(frmMain.TraceInfo(frmMain.PrimaryTraceIndex, 0)).Points(index).X, 3)
-            cmbLocation.Items.Add(temp)
+            PointLocation = FormatNumber(frmMain.zg1.GraphPane.CurveList(frmMain.TraceInfo(frmMain.PrimaryTraceIndex, 0)).Points(index).X, 3)
+            cmbLocation.Items.Add(PointLocation)
         Next
 
     End Sub
@@ -15,7 +15,7 @@ Public Class frmAddEvent
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Dim Eventindex As Int16
         Dim index As Int16
-        Dim tmp As Single
+        Dim ListedLocation As Single
         Dim j As Int16
         ' The event text must match a listed type exactly, or the user is prompted and nothing is
         ' added.
@@ -37,8 +37,8 @@ Public Class frmAddEvent
             Exit Sub
         End If
         For j = 0 To cmbLocation.Items.Count - 1
-            tmp = FormatNumber(cmbLocation.Items(j).ToString, 3)
-            If cmbLocation.Text <= tmp Then
+            ListedLocation = FormatNumber(cmbLocation.Items(j).ToString, 3)
+            If cmbLocation.Text <= ListedLocation Then
                 If j > 0 Then Eventindex = j - 1
                 Exit For
             Else
@@ -52,15 +52,9 @@ Public Class frmAddEvent
 
         frmMain.AddEvent(cmbEventType.SelectedIndex, Eventindex)
         Me.Close()
-
-        Exit Sub
-
-
     End Sub
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         Me.Close()
-
-        Exit Sub
     End Sub
 End Class

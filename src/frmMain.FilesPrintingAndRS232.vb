@@ -47,7 +47,7 @@ Partial Public Class frmMain
                 Else
                     filetext.AppendLine(curLine)
                 End If
-                LastIndex = CShort(LastIndex + 1)
+                LastIndex += 1
             Loop
             filereader.Close()
             filereader.Dispose()
@@ -72,7 +72,7 @@ Partial Public Class frmMain
         Dim TraceFileName As String
         ' Files are deleted one at a time; a failure is shown and the loop carries on with the
         ' next selected item.
-        For i = 0 To CShort(TraceList.SelectedItems.Count - 1)
+        For i = 0 To TraceList.SelectedItems.Count - 1
             Try
                 TraceFileName = TraceListDirectory & TraceList.Items(TraceList.SelectedItems(i).Index).Text
                 ' The overload with UICancelOption is named: Mono's three-argument one deletes a directory.

@@ -121,13 +121,13 @@ Partial Public Class frmMain
 
             'create first red vertical line
             Dim Curve As ZedGraph.LineItem = zg1.GraphPane.AddCurve("SpliceCurve1", myPointList, Color.Red, ZedGraph.SymbolType.Default)
-            CType(Curve.Line, ZedGraph.LineBase).Width = 3.0F
+            Curve.Line.Width = 3.0F
             Curve.Label.IsVisible = False
             Curve.IsVisible = True
 
             'create secong red vertical line
             Dim Curve2 As ZedGraph.LineItem = zg1.GraphPane.AddCurve("SpliceCurve2", myPointList2, Color.Red, ZedGraph.SymbolType.Default)
-            CType(Curve2.Line, ZedGraph.LineBase).Width = 3.0F
+            Curve2.Line.Width = 3.0F
             Curve2.Label.IsVisible = False
             Curve2.IsVisible = True
 
@@ -243,7 +243,6 @@ Partial Public Class frmMain
         Dim Para2_4Save As Boolean, Para2_3Save As Boolean, Para2_2Save As Boolean
         Dim internalLen As Short, K As Integer
         Dim lambda As Single
-        Dim mysplinecurve As ZedGraph.LineItem
         Dim myTrace As New ArrayList
         Dim reader1 As StreamReader, myline As String
         Dim C As Color
@@ -572,7 +571,7 @@ goodfile:
 
         ' The curve label is the full file name. ChangePrimaryTrace finds this curve through
         ' TraceInfo(n, 0), which has to hold the same string.
-        mysplinecurve = zg1.GraphPane.AddCurve(FileName, mypts, C, ZedGraph.SymbolType.Default)
+        zg1.GraphPane.AddCurve(FileName, mypts, C, ZedGraph.SymbolType.Default)
         zg1.GraphPane.CurveList.Item(FileName).Label.IsVisible = True
 
     End Sub

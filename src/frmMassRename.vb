@@ -27,7 +27,7 @@ Public Class frmMassRename
         End If
 
         Try
-            For i = 0 To CShort(frmMain.TraceList.SelectedItems.Count() - 1)
+            For i = 0 To frmMain.TraceList.SelectedItems.Count() - 1
                 ' Both sides are lowercased, so the match ignores case but the new name comes out
                 ' in lower case. Only the first match is replaced, e.g. "Route_A.trc" with find
                 ' "route" and replace "Loop" gives "Loop_a.trc".
