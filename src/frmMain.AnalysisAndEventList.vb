@@ -5,17 +5,15 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     '*Meas Type*
-    'TraceInfo(x,0) = CurveList index
-    'TraceInfo(x,1) = Filename
-    'TraceInfo(x,2) = MeasType (index corresponds to index for icons in ilfeatures )
-    'TraceInfo(x,3) = Wavelength
-    'TraceInfo(x,4) = PulseWidth (corresponds with ipw - pulsewindow)
-    'TraceInfo(x,5) = Range (Short, Med, Long)
-    'TraceInfo(x,6) = Averaging
-    'TraceInfo(x,7) = RefLevel
+    'TraceInfo(x,0) = Filename, also the label of its curve in CurveList
+    'TraceInfo(x,1) = IOR
+    'TraceInfo(x,2) = MeasType (1 normal range, 4 extended)
+    'TraceInfo(x,3) = Scan mode (Done, Abort, RealTime)
+    'TraceInfo(x,4) = Fewest points for a dB/Km loss
+    'TraceInfo(x,5) = Range (Short, Medium, Long)
+    'TraceInfo(x,6) = Wavelength
+    'TraceInfo(x,7) = Offset
     'TraceInfo(x,8) = kFactor
-    'TraceInfo(x,9) = RefractionIndex
-    'TraceInfo(x,10) = Backscatter
 
 #Region "Analysis"
     Private Sub AnalyzeTrace()
